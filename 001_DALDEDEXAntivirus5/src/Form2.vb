@@ -1,0 +1,27 @@
+Public Class Form2
+
+    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Path is read from Form1's selected ListBox4 item, so an item must be selected before
+        ' this form is shown.
+        TextBox1.Text = Form1.ListBox4.SelectedItem
+        Try
+            FileSystem.Kill(Form1.ListBox4.SelectedItem)
+            FileSystem.Kill(Form1.ListBox4.SelectedItem)
+            FileSystem.Kill(TextBox1.Text)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MetroButton1.Click
+        Try
+            FileSystem.Kill(Form1.ListBox4.SelectedItem)
+            FileSystem.Kill(Form1.ListBox4.SelectedItem)
+            FileSystem.Kill(TextBox1.Text)
+        Catch ex As Exception
+
+        End Try
+        ' Closes even if deletion failed, because the Try above swallows every error.
+        Me.Close()
+    End Sub
+End Class

@@ -26,10 +26,9 @@ Partial Class Form2
         Me.MetroControlBox1 = New MetroSuite.MetroControlBox()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         Me.MetroButton1 = New MetroSuite.MetroButton()
-        Me.MetroLabel1 = New MetroControls.MetroLabel()
-        Me.MetroPictureBox1 = New MetroControls.MetroPictureBox()
-        Me.MetroLabel2 = New MetroControls.MetroLabel()
-        CType(Me.MetroPictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.MetroLabel1 = New MetroSuite.MetroLabel()
+        Me.MetroPictureBox1 = New MetroSuite.MetroPicturebox()
+        Me.MetroLabel2 = New MetroSuite.MetroLabel()
         Me.SuspendLayout()
         '
         'MetroControlBox1
@@ -60,19 +59,19 @@ Partial Class Form2
         '
         'MetroButton1
         '
-        MetroColorScheme1.BackgroundColorHover = System.Drawing.Color.Green
-        MetroColorScheme1.BackgroundColorNormal = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer))
-        MetroColorScheme1.BackgroundColorPressed = System.Drawing.Color.Green
+        MetroColorScheme1.HoverFillColor = System.Drawing.Color.Green
+        MetroColorScheme1.FillColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer))
+        MetroColorScheme1.PressFillColor = System.Drawing.Color.Green
         MetroColorScheme1.BorderColor = System.Drawing.Color.FromArgb(CType(CType(98, Byte), Integer), CType(CType(98, Byte), Integer), CType(CType(98, Byte), Integer))
-        MetroColorScheme1.BorderColorHover = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(240, Byte), Integer))
-        MetroColorScheme1.BorderColorPressed = System.Drawing.Color.FromArgb(CType(CType(101, Byte), Integer), CType(CType(101, Byte), Integer), CType(CType(101, Byte), Integer))
+        MetroColorScheme1.AccentColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(164, Byte), Integer), CType(CType(240, Byte), Integer))
+        MetroColorScheme1.PressAccentColor = System.Drawing.Color.FromArgb(CType(CType(101, Byte), Integer), CType(CType(101, Byte), Integer), CType(CType(101, Byte), Integer))
         Me.MetroButton1.ColorScheme = MetroColorScheme1
         Me.MetroButton1.Font = New System.Drawing.Font("Segoe UI", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.MetroButton1.ForeColor = System.Drawing.Color.WhiteSmoke
         Me.MetroButton1.Location = New System.Drawing.Point(12, 210)
         Me.MetroButton1.Name = "MetroButton1"
         Me.MetroButton1.Size = New System.Drawing.Size(370, 29)
-        Me.MetroButton1.Style = MetroSuite.Style.Green
+        Me.MetroButton1.Style = MetroSuite.Design.Style.Green
         Me.MetroButton1.TabIndex = 4
         Me.MetroButton1.Text = "Sterge virusul si inchide!"
         '
@@ -93,21 +92,18 @@ Partial Class Form2
         'MetroPictureBox1
         '
         Me.MetroPictureBox1.BackColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.MetroPictureBox1.BackColor2 = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.MetroPictureBox1.BackColor3 = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
-        Me.MetroPictureBox1.BorderColor = System.Drawing.Color.Empty
+        Me.MetroPictureBox1.ColorScheme.BorderColor = System.Drawing.Color.Empty
         Me.MetroPictureBox1.DrawBorders = False
         Me.MetroPictureBox1.Image = My.Resources.Resources._1373981613_security_low
         Me.MetroPictureBox1.Location = New System.Drawing.Point(-36, 38)
         Me.MetroPictureBox1.Name = "MetroPictureBox1"
         Me.MetroPictureBox1.Size = New System.Drawing.Size(165, 72)
-        Me.MetroPictureBox1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
-        Me.MetroPictureBox1.SubText = ""
-        Me.MetroPictureBox1.SubTextColor = System.Drawing.Color.White
-        Me.MetroPictureBox1.SubTextFont = New System.Drawing.Font("Segoe UI", 9.0!)
+        Me.MetroPictureBox1.ImageMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.MetroPictureBox1.Text = ""
+        Me.MetroPictureBox1.ForeColor = System.Drawing.Color.White
+        Me.MetroPictureBox1.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.MetroPictureBox1.TabIndex = 5
         Me.MetroPictureBox1.TabStop = False
-        Me.MetroPictureBox1.UseWhiteImage = False
         '
         'MetroLabel2
         '
@@ -139,7 +135,6 @@ Partial Class Form2
         Me.Name = "Form2"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Virus Detectat! - DALDEDEX. Antivirus 5 Pro"
-        CType(Me.MetroPictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -147,7 +142,7 @@ Partial Class Form2
     Friend WithEvents MetroControlBox1 As MetroSuite.MetroControlBox
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents MetroButton1 As MetroSuite.MetroButton
-    Friend WithEvents MetroPictureBox1 As MetroControls.MetroPictureBox
-    Friend WithEvents MetroLabel1 As MetroControls.MetroLabel
-    Friend WithEvents MetroLabel2 As MetroControls.MetroLabel
+    Friend WithEvents MetroPictureBox1 As MetroSuite.MetroPicturebox
+    Friend WithEvents MetroLabel1 As MetroSuite.MetroLabel
+    Friend WithEvents MetroLabel2 As MetroSuite.MetroLabel
 End Class

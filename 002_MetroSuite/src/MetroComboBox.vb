@@ -264,12 +264,12 @@ Public Class MetroComboBox
         MyBase.OnMouseUp(e)
     End Sub
 
-    Protected Sub OnGotFocus(sender As Object, e As System.EventArgs)
+    Protected Sub OnGotFocus(sender As Object, e As System.EventArgs) Handles Me.GotFocus
         _CurrentState = MouseState.Over
         Invalidate()
     End Sub
 
-    Protected Sub OnLostFocus(sender As Object, e As System.EventArgs)
+    Protected Sub OnLostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
         _CurrentState = MouseState.None
         _Expanded = False
         Invalidate()

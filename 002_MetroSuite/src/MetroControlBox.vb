@@ -18,7 +18,7 @@ Public Class MetroControlBox
     ''' Hit areas for the three buttons in control coordinates. Every mouse handler tests them in
     ''' the order min, max, close, so where two overlap the earlier one wins.
     ''' </summary>
-    Dim rectmin, rectmax, rectclo As Rectangle
+    Dim rectmin As New Rectangle(0, 0, 36, 26), rectmax As New Rectangle(36, 0, 36, 26), rectclo As New Rectangle(72, 0, 38, 26)
 
     Private _AttachToForm As Boolean
 

@@ -51,6 +51,71 @@ Partial Public Class MetroHexaChart
 
 #End Region
 
+#Region "Zeichnen"
+    ''' <summary>
+    ''' The hexagon stands on a corner: its centre lies HexagonGap + HexagonSideLength from the top
+    ''' and left edges, and corner i is the one 60° * i clockwise from the top. The legend follows
+    ''' one HexagonGap below the bottom corner.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        Dim g As Graphics = e.Graphics
+        g.SmoothingMode = SmoothingMode.AntiAlias
+
+        Dim mid As New Point(_HexagonGap + _HexagonSideLength, _HexagonGap + _HexagonSideLength)
+        Dim points(5) As Point
+        For i = 0 To 5
+            Dim angle As Double = (i * 60 - 90) * Math.PI / 180
+            points(i) = New Point(CInt(mid.X + _HexagonSideLength * Math.Cos(angle)), CInt(mid.Y + _HexagonSideLength * Math.Sin(angle)))
+        Next
+
+        If _DrawHexagonShadow Then g.DrawPolygon(New Pen(ColorScheme._ShadowColor, _HexagonShadowWidth), points)
+        DrawInnerStructure(g, mid, points)
+        g.DrawPolygon(New Pen(ColorScheme._HexagonColor, _HexagonLineWidth), points)
+
+        ' Each value is a percentage of the way from the centre to its corner.
+        For Each d As MetroHexaChartData In _data
+            If d.Values Is Nothing Then Continue For
+            Dim dataPoints(5) As Point
+            For i = 0 To 5
+                dataPoints(i) = GetPointOnLine(mid, points(i), d.Values(i))
+            Next
+
+            If _DrawDataShadow Then g.DrawPolygon(New Pen(ColorScheme._ShadowColor, _DataLineWidth + 3), dataPoints)
+            If _DrawFilledData Then
+                Dim fill As Brush = New SolidBrush(d.FillColor)
+                If d.UseGradient Then fill = New LinearGradientBrush(New Rectangle(_HexagonGap, _HexagonGap, 2 * _HexagonSideLength, 2 * _HexagonSideLength), d.FillColor, d.GradientColor, LinearGradientMode.Vertical)
+                If d.UseFillStyle Then fill = New HatchBrush(d.FillStyle, d.FillColor, Color.Transparent)
+                g.FillPolygon(fill, dataPoints)
+            End If
+            If _DrawDataBorders Then g.DrawPolygon(New Pen(d.BorderColor, _DataLineWidth), dataPoints)
+            If _DrawDataPoints Then
+                For Each pt As Point In dataPoints
+                    g.FillEllipse(New SolidBrush(d.PointColor), pt.X - 3, pt.Y - 3, 6, 6)
+                Next
+            End If
+        Next
+
+        ' One legend line a data set, in the order of Data, so that entry i of _DataRects is Data(i).
+        _DataRects.Clear()
+        If _DrawDataNames Then
+            Dim top As Integer = mid.Y + _HexagonSideLength + _HexagonGap
+            For Each d As MetroHexaChartData In _data
+                Dim entry As New Rectangle(_HexagonGap, top, Width - 2 * _HexagonGap, Font.Height)
+                g.FillRectangle(New SolidBrush(d.BorderColor), entry.X, entry.Y + (entry.Height - 8) \ 2, 8, 8)
+                g.DrawString(d.Name, Font, New SolidBrush(ForeColor), entry.X + 12, entry.Y)
+                _DataRects.Add(entry)
+                top += entry.Height
+            Next
+        End If
+
+        MyBase.OnPaint(e)
+    End Sub
+
+    Private Sub Data_Changed(ByVal sender As Object, ByVal e As MetroHexaChartDataCollectionEventArgs) Handles _data.ItemAdded, _data.ItemRemoving
+        Invalidate()
+    End Sub
+#End Region
+
 #Region "Privates"
 
     ''' <summary>

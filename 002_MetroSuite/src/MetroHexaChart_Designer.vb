@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports System.Windows.Forms.Design
 
 <ComponentModel.Designer(GetType(MetroHexaChartDesigner))> _
@@ -445,7 +444,7 @@ Partial Public Class MetroHexaChart
         End Get
     End Property
 
-    Private _data As New MetroHexaChartDataCollection
+    Private WithEvents _data As New MetroHexaChartDataCollection
 
 #End Region
 

@@ -235,12 +235,19 @@ Public Class MetroNavigationButton
         End Sub
     End Class
 
-    Private circleRect As RectangleF
-    Private arrowPath As GraphicsPath
+    ''' <summary>
+    ''' Both live in the 24-unit square of OnPaint: the circle is centred on (11.5, 11.5) and the
+    ''' arrow points left; DrawNormal and the others mirror it for ArrowDirection.Right.
+    ''' </summary>
+    Private circleRect As New RectangleF(1, 1, 21, 21)
+    Private arrowPath As New GraphicsPath()
     Public Sub New()
         ' Must run before any paint or Style change, because both read ColorScheme's fields
         ' without a null check.
         ColorScheme = New MainColorScheme()
+        arrowPath.AddLines({New PointF(12, 7), New PointF(7.5F, 11.5F), New PointF(12, 16)})
+        arrowPath.StartFigure()
+        arrowPath.AddLine(7.5F, 11.5F, 16.5F, 11.5F)
 
     End Sub
 
@@ -260,7 +267,7 @@ Public Class MetroNavigationButton
 
         ' Only one state is drawn per paint. Each Draw method changes the shared transform, so
         ' drawing a second state in the same pass would inherit that change.
-        Select Case state
+        Select Case If(Enabled, state, ButtonState.Disabled)
             Case ButtonState.Normal
                 DrawNormal(g, ArrowDirection)
                 Exit Select

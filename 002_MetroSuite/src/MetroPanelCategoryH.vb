@@ -65,11 +65,11 @@ Public Class MetroPanelCategoryHActionList
             MyPanel.ColorScheme.BorderColorHover = value
         End Set
     End Property
-    Public Property Style() As Style.StyleChooser
+    Public Property Style() As Style
         Get
             Return MyPanel.Style
         End Get
-        Set(value As Style.StyleChooser)
+        Set(value As Style)
             MyPanel.Style = value
         End Set
     End Property

@@ -709,7 +709,7 @@ Public Class MetroPicturebox
     ''' </summary>
     Private Shared Function DrawReflection(ByVal img As Image, ByVal toBG As Color) As Image
         Dim reflectionHeigth As Integer = img.Height + 100
-        Dim b As New Bitmap(img.Width, reflectionHeigth, Imaging.PixelFormat.Format64bppPArgb)
+        Dim b As New Bitmap(img.Width, reflectionHeigth, Imaging.PixelFormat.Format32bppPArgb)
 
         ' The gradient spans the full height, but only the bottom band is filled. For a 200 px
         ' image the band covers positions 200 to 300 of 300, so it starts two thirds of the way to

@@ -91,15 +91,16 @@ Public Class MetroTrackBar
         MyBase.UpdateStyles()
         Me.Size = New Size(200, 20)
         ' Style Light replaces the green default left colour of MainColorScheme with the blue one.
-        Me.Style = MetroSuite.Style.Styles.Light
+        Me.Style = MetroSuite.Style.Light
         ' This sets the start position. With the defaults above it gives 0.5 * (200 - 6) = 97.
         OnResize()
     End Sub
     ' Schalter und Linie werden neu berechnet
     Private Sub OnResize()
         ' The free travel is Width minus sliderWidth, so the switch never leaves the control. For
-        ' example, val 50 of 0..100 at Width 200 gives 0.5 * 194 = 97.
-        sliderPos = Convert.ToInt32(((val - minVal) / (maxVal - minVal)) * (MyBase.Width - sliderWidth))
+        ' example, val 50 of 0..100 at Width 200 gives 0.5 * 194 = 97. An empty range (Minimum =
+        ' Maximum) counts as 1, which puts the switch at the start.
+        sliderPos = Convert.ToInt32(((val - minVal) / Math.Max(1, maxVal - minVal)) * (MyBase.Width - sliderWidth))
         MyBase.Invalidate()
     End Sub
     Private Sub OnResize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SizeChanged
@@ -318,35 +319,35 @@ Public Class MetroTrackBar
     End Property
     Public _UseFixedSize As Boolean = True
     <Description("Setzt das Design.")> _
-    Public Property Style() As Style.Styles
+    Public Property Style() As Style
         Get
             Return Me._Style
         End Get
-        Set(ByVal value As Style.Styles)
-            If value = MetroSuite.Style.Styles.Light Then
+        Set(ByVal value As Style)
+            If value = MetroSuite.Style.Light Then
                 ' These write the backing fields directly, so any colours set earlier are
                 ' replaced.
                 ColorScheme._RightColor = System.Drawing.Color.FromArgb(229, 229, 229)
                 ColorScheme._LeftColor = System.Drawing.Color.FromArgb(0, 164, 240)
                 ColorScheme._SwitchColor = System.Drawing.Color.FromArgb(101, 101, 101)
                 Me.UseSwitchBorders = True
-            ElseIf value = MetroSuite.Style.Styles.Dark Then
+            ElseIf value = MetroSuite.Style.Dark Then
                 ColorScheme._RightColor = System.Drawing.Color.FromArgb(98, 98, 98)
                 ColorScheme._LeftColor = System.Drawing.Color.FromArgb(0, 164, 240)
                 ColorScheme._SwitchColor = System.Drawing.Color.FromArgb(51, 51, 51)
                 Me.UseSwitchBorders = False
-            ElseIf value = MetroSuite.Style.Styles.Soap Then
+            ElseIf value = MetroSuite.Style.Soap Then
                 ColorScheme._RightColor = System.Drawing.Color.FromArgb(229, 229, 229)
                 ColorScheme._LeftColor = System.Drawing.Color.FromArgb(80, 169, 45)
                 ColorScheme._SwitchColor = System.Drawing.Color.FromArgb(118, 118, 118)
                 Me.UseSwitchBorders = True
-            ElseIf value = MetroSuite.Style.Styles.Costum Then
+            ElseIf value = MetroSuite.Style.Costum Then
             End If
             Me._Style = value
             MyBase.Invalidate()
         End Set
     End Property
-    Public _Style As Style.Styles = MetroSuite.Style.Styles.Light
+    Public _Style As Style = MetroSuite.Style.Light
 End Class
 Public Class MetroTrackBarActionList
 
@@ -382,11 +383,11 @@ Public Class MetroTrackBarActionList
             Me._trackbar.ColorScheme.SwitchColor = value
         End Set
     End Property
-    Public Property Style() As Style.Styles
+    Public Property Style() As Style
         Get
             Return Me._trackbar.Style
         End Get
-        Set(ByVal value As Style.Styles)
+        Set(ByVal value As Style)
             ' This goes through the Style setter, so picking a style in the smart tag overwrites
             ' the three colours above.
             Me._trackbar.Style = value

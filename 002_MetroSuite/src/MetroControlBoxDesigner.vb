@@ -1,0 +1,5 @@
+Imports System.Windows.Forms.Design
+
+Public Class MetroControlBoxDesigner
+    Inherits ControlDesigner
+End Class

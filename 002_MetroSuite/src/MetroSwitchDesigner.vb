@@ -1,0 +1,5 @@
+Imports System.Windows.Forms.Design
+
+Public Class MetroSwitchDesigner
+    Inherits ControlDesigner
+End Class

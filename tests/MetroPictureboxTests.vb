@@ -1,0 +1,98 @@
+Imports MetroSuite
+
+Public Class MetroPictureboxTests
+
+    Private Function Square(ByVal size As Integer, ByVal colour As Color) As Bitmap
+        Dim bmp As New Bitmap(size, size)
+        Using g = Graphics.FromImage(bmp)
+            g.Clear(colour)
+        End Using
+        Return bmp
+    End Function
+
+    <Fact>
+    Public Sub DrawsGlowImageCaptionStripAndBorders()
+        Dim picture As New MetroPicturebox With {.Size = New Size(100, 100), .Image = Square(20, Color.Red), .DrawTextbox = True,
+                                                 .Text = "Bild", .DrawBorders = True, .DoGlowAnimation = False, .BackColor = Color.White}
+        picture.ColorScheme.TextboxColor = Color.Yellow
+        Dim look = Snapshot(picture)
+        Assert.Equal(Argb(Color.Red), Argb(look.GetPixel(15, 15)))
+        Assert.Equal(Argb(Color.Yellow), Argb(look.GetPixel(20, 60)))
+        Assert.Equal(Argb(Color.FromArgb(98, 98, 98)), Argb(look.GetPixel(10, 40)))
+        Assert.True(look.GetPixel(8, 40).R < look.GetPixel(1, 40).R, "the glow darkens the edge")
+    End Sub
+
+    <Fact>
+    Public Sub ImageModesPlaceTheImage()
+        Dim picture As New MetroPicturebox With {.Size = New Size(100, 100), .Image = Square(20, Color.Red), .DoGlowAnimation = False}
+        picture.ImageMode = PictureBoxSizeMode.CenterImage
+        Dim look = Snapshot(picture)
+        Assert.Equal(New Point(40, 40), picture.ImageLocation)
+        Assert.Equal(Argb(Color.Red), Argb(look.GetPixel(50, 50)))
+
+        picture.ImageMode = PictureBoxSizeMode.StretchImage
+        look = Snapshot(picture)
+        Assert.Equal(New Point(10, 10), picture.ImageLocation)
+        Assert.Equal(Argb(Color.Red), Argb(look.GetPixel(85, 85)))
+
+        picture.ImageMode = PictureBoxSizeMode.Normal
+        look = Snapshot(picture)
+        Assert.NotEqual(Argb(Color.Red), Argb(look.GetPixel(85, 85)))
+    End Sub
+
+    <Fact>
+    Public Sub SetImageEffectTurnsAndFlipsTheImageAsRotateFlipWould()
+        ' Red left half, blue right half, a green corner at the top left.
+        Dim source As New Bitmap(40, 20)
+        Using g = Graphics.FromImage(source)
+            g.FillRectangle(Brushes.Red, 0, 0, 20, 20)
+            g.FillRectangle(Brushes.Blue, 20, 0, 20, 20)
+            g.FillRectangle(Brushes.Lime, 0, 0, 8, 8)
+        End Using
+        Dim path = IO.Path.GetTempFileName() & ".png"
+        source.Save(path, Imaging.ImageFormat.Png)
+
+        For Each effect In {(MetroPicturebox.ImageEffects.Rotate90, RotateFlipType.Rotate90FlipNone),
+                            (MetroPicturebox.ImageEffects.Rotate180, RotateFlipType.Rotate180FlipNone),
+                            (MetroPicturebox.ImageEffects.Rotate270, RotateFlipType.Rotate270FlipNone),
+                            (MetroPicturebox.ImageEffects.FlipHorizontally, RotateFlipType.RotateNoneFlipX),
+                            (MetroPicturebox.ImageEffects.FlipVertically, RotateFlipType.RotateNoneFlipY)}
+            Dim picture As New MetroPicturebox()
+            picture.SetImageEffect(path, effect.Item1)
+            Dim expected As New Bitmap(source)
+            expected.RotateFlip(effect.Item2)
+            Dim actual = DirectCast(picture.Image, Bitmap)
+            Assert.Equal(expected.Size, actual.Size)
+            For Each pt In {New Point(3, 3), New Point(expected.Width - 4, 3), New Point(3, expected.Height - 4), New Point(expected.Width - 4, expected.Height - 4)}
+                Assert.Equal(Argb(expected.GetPixel(pt.X, pt.Y)), Argb(actual.GetPixel(pt.X, pt.Y)))
+            Next
+        Next
+
+        Dim reflected As New MetroPicturebox()
+        reflected.SetImageEffect(path, MetroPicturebox.ImageEffects.Reflection)
+        Assert.Equal(New Size(40, 120), reflected.Image.Size)
+        Assert.Equal(Argb(Color.Lime), Argb(DirectCast(reflected.Image, Bitmap).GetPixel(3, 3)))
+        IO.File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub HoverTakesTheAnimationColourAndTheGlowFadesIn()
+        Dim picture As New MetroPicturebox With {.Size = New Size(100, 100), .UseHoverEffect = True}
+        Dim before = Snapshot(picture).GetPixel(50, 89)
+        Raise(picture, "OnMouseEnter", EventArgs.Empty)
+        picture.StopTimer()
+        Assert.Equal(picture.ColorScheme.GlowAnimationColor, picture.ColorScheme.BorderColor)
+        Assert.Equal(picture.ColorScheme.GlowAnimationColor, picture.ForeColor)
+        For i = 1 To 40
+            picture.Tick()
+        Next
+        Dim after = Snapshot(picture).GetPixel(50, 89)
+        Assert.True(after.B > after.R AndAlso Argb(after) <> Argb(before), "the glow shows in the animation colour")
+
+        Raise(picture, "OnMouseLeave", EventArgs.Empty)
+        picture.StopTimer()
+        Assert.Equal(Color.FromArgb(98, 98, 98), picture.ColorScheme.BorderColor)
+        Assert.Equal(Color.Black, picture.ForeColor)
+    End Sub
+
+End Class

@@ -1,0 +1,50 @@
+Imports MetroSuite.ControlExtensionCollection
+
+Public Class SyntaxHighlightingTests
+
+    Private Function ColourAt(ByVal box As RichTextBox, ByVal index As Integer) As Color
+        box.Select(index, 1)
+        Return box.SelectionColor
+    End Function
+
+    <Fact>
+    Public Sub HighlightWordsColoursEveryMatchInAnyCase()
+        Dim bold As New Font("Segoe UI", 9, FontStyle.Bold)
+        Dim box As New RichTextBox With {.Text = "Dim a As String: DIM b"}
+        SyntaxHighlighting.HighlightWords(box, New List(Of SyntaxHighlighting.WORD) From {
+            New SyntaxHighlighting.WORD With {.strText = "dim", .cColor = Color.Blue},
+            New SyntaxHighlighting.WORD With {.strText = "string", .cColor = Color.Red}})
+        Assert.Equal({Color.Blue, Color.Blue, Color.Red}, {ColourAt(box, 0), ColourAt(box, 17), ColourAt(box, 9)})
+        Assert.NotEqual(Color.Blue, ColourAt(box, 4))
+
+        box = New RichTextBox With {.Text = "Dim a As String"}
+        SyntaxHighlighting.HighlightWords(box, New List(Of String) From {"as"}, Color.Green)
+        Assert.Equal(Color.Green, ColourAt(box, 6))
+
+        SyntaxHighlighting.HighlightWords(box, New List(Of String) From {"string"}, Color.Red, bold)
+        Assert.Equal(Color.Red, ColourAt(box, 9))
+        Assert.True(box.SelectionFont.Bold)
+    End Sub
+
+    <Fact>
+    Public Sub HighlightFromToColoursEachPairFromItsStartChar()
+        Dim bold As New Font("Segoe UI", 9, FontStyle.Bold)
+        For Each withFont In {False, True}
+            Dim box As New RichTextBox With {.Text = "a[bc]d[ef]g"}
+            If withFont Then
+                SyntaxHighlighting.HighlightFromTo(box, "["c, "]"c, Color.Red, bold)
+            Else
+                SyntaxHighlighting.HighlightFromTo(box, "["c, "]"c, Color.Red)
+            End If
+            Dim coloured = Enumerable.Range(0, box.TextLength).Where(Function(i) ColourAt(box, i) = Color.Red).ToArray()
+            Assert.Equal({1, 2, 3, 6, 7, 8}, coloured)
+            box.Select(2, 1)
+            Assert.Equal(withFont, box.SelectionFont.Bold)
+        Next
+
+        Dim unclosed As New RichTextBox With {.Text = "a[bc"}
+        SyntaxHighlighting.HighlightFromTo(unclosed, "["c, "]"c, Color.Red)
+        Assert.DoesNotContain(Enumerable.Range(0, 4), Function(i) ColourAt(unclosed, i) = Color.Red)
+    End Sub
+
+End Class

@@ -20,25 +20,30 @@ Public Class ProgramTests
     ''' <summary>
     ''' Lists path in Form1, picks it (or nothing) and double-clicks it; once Form2 is up, notes
     ''' the path it shows and whether the file still exists, then closes it with close, as a user
-    ''' would. Returns what was noted.
+    ''' would. Returns what was noted. A dialog that stays open is closed here, and fails the test.
     ''' </summary>
     Private Function Pick(ByVal path As String, ByVal picked As Boolean, ByVal close As Action(Of DALDEDEX.Antivirus_5.Form2)) As (Shown As String, Existed As Boolean)
         Dim form1 = MyProject.Forms.Form1
         form1.Show()
         form1.ListBox4.Items.Add(path)
         form1.ListBox4.SelectedIndex = If(picked, form1.ListBox4.Items.Count - 1, -1)
-        Dim shown As String = Nothing, existed As Boolean
+        Dim shown As String = Nothing, existed As Boolean, ticks = 0
         Dim timer As New Timer With {.Interval = 20}
         AddHandler timer.Tick, Sub()
                                    If Not MyProject.Forms.Form2.Visible Then Return
-                                   timer.Stop()
-                                   shown = MyProject.Forms.Form2.TextBox1.Text
-                                   existed = IO.File.Exists(path)
-                                   close(MyProject.Forms.Form2)
+                                   ticks += 1
+                                   If ticks = 1 Then
+                                       shown = MyProject.Forms.Form2.TextBox1.Text
+                                       existed = IO.File.Exists(path)
+                                       close(MyProject.Forms.Form2)
+                                   ElseIf ticks = 25 Then
+                                       MyProject.Forms.Form2.Close()
+                                   End If
                                End Sub
         timer.Start()
         Raise(form1.ListBox4, "OnDoubleClick", EventArgs.Empty)
-        Assert.False(MyProject.Forms.Form2.Visible)
+        timer.Stop()
+        Assert.True(ticks = 1, "Form2 stayed open after it was closed")
         Return (shown, existed)
     End Function
 

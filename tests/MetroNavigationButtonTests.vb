@@ -1,25 +1,21 @@
 Imports MetroSuite
 
+''' <summary>
+''' At 48 x 48 the 24-unit square is scaled by 2: the circle's top is at (23, 2), and the arrow's
+''' upper arm crosses y 18 at x 20 when it points left and at x 26 when it points right.
+''' </summary>
 Public Class MetroNavigationButtonTests
-
-    ''' <summary>
-    ''' At 48 x 48 the 24-unit square is scaled by 2: the circle's top is at (23, 2), and the arrow's
-    ''' upper arm crosses y 18 at x 20 when it points left and at x 26 when it points right.
-    ''' </summary>
-    Private Function Look(ByVal button As MetroNavigationButton) As Bitmap
-        Return Snapshot(button)
-    End Function
 
     <Fact>
     Public Sub NormalHoverPressedAndDisabledLooksDifferWhereTheCircleIs()
         Dim button As New MetroNavigationButton With {.Size = New Size(48, 48)}
-        Dim normal = Look(button).GetPixel(23, 2)
+        Dim normal = Snapshot(button).GetPixel(23, 2)
         Raise(button, "OnMouseEnter", EventArgs.Empty)
-        Dim hover = Look(button).GetPixel(23, 2)
+        Dim hover = Snapshot(button).GetPixel(23, 2)
         Raise(button, "OnMouseDown", Mouse(24, 24))
-        Dim pressed = Look(button).GetPixel(23, 2)
+        Dim pressed = Snapshot(button).GetPixel(23, 2)
         button.Enabled = False
-        Dim disabled = Look(button).GetPixel(23, 2)
+        Dim disabled = Snapshot(button).GetPixel(23, 2)
 
         Assert.Equal(Argb(Color.FromArgb(98, 98, 98)), Argb(normal))
         Assert.Equal(Argb(Color.FromArgb(0, 164, 240)), Argb(hover))
@@ -32,10 +28,10 @@ Public Class MetroNavigationButtonTests
         Dim button As New MetroNavigationButton With {.Size = New Size(48, 48)}
         Dim changes = 0
         AddHandler button.ArrowDirectionChanged, Sub() changes += 1
-        Dim left = Look(button)
+        Dim left = Snapshot(button)
         button.ArrowDirection = ArrowDirection.Right
         button.ArrowDirection = ArrowDirection.Right
-        Dim right = Look(button)
+        Dim right = Snapshot(button)
 
         Assert.Equal(1, changes)
         Assert.True(left.GetPixel(20, 18).R < 150)

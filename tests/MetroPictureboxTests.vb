@@ -52,26 +52,30 @@ Public Class MetroPictureboxTests
         Dim path = IO.Path.GetTempFileName() & ".png"
         source.Save(path, Imaging.ImageFormat.Png)
 
-        For Each effect In {(MetroPicturebox.ImageEffects.Rotate90, RotateFlipType.Rotate90FlipNone),
-                            (MetroPicturebox.ImageEffects.Rotate180, RotateFlipType.Rotate180FlipNone),
-                            (MetroPicturebox.ImageEffects.Rotate270, RotateFlipType.Rotate270FlipNone),
-                            (MetroPicturebox.ImageEffects.FlipHorizontally, RotateFlipType.RotateNoneFlipX),
-                            (MetroPicturebox.ImageEffects.FlipVertically, RotateFlipType.RotateNoneFlipY)}
+        ' Where the green corner ends up after each effect.
+        For Each effect In {(MetroPicturebox.ImageEffects.Rotate90, New Size(20, 40), New Point(16, 3)),
+                            (MetroPicturebox.ImageEffects.Rotate180, New Size(40, 20), New Point(36, 16)),
+                            (MetroPicturebox.ImageEffects.Rotate270, New Size(20, 40), New Point(3, 36)),
+                            (MetroPicturebox.ImageEffects.FlipHorizontally, New Size(40, 20), New Point(36, 3)),
+                            (MetroPicturebox.ImageEffects.FlipVertically, New Size(40, 20), New Point(3, 16))}
             Dim picture As New MetroPicturebox()
             picture.SetImageEffect(path, effect.Item1)
-            Dim expected As New Bitmap(source)
-            expected.RotateFlip(effect.Item2)
             Dim actual = DirectCast(picture.Image, Bitmap)
-            Assert.Equal(expected.Size, actual.Size)
-            For Each pt In {New Point(3, 3), New Point(expected.Width - 4, 3), New Point(3, expected.Height - 4), New Point(expected.Width - 4, expected.Height - 4)}
-                Assert.Equal(Argb(expected.GetPixel(pt.X, pt.Y)), Argb(actual.GetPixel(pt.X, pt.Y)))
+            Assert.Equal(effect.Item2, actual.Size)
+            For Each pt In {New Point(3, 3), New Point(actual.Width - 4, 3), New Point(3, actual.Height - 4), New Point(actual.Width - 4, actual.Height - 4)}
+                Assert.Equal(pt = effect.Item3, Argb(actual.GetPixel(pt.X, pt.Y)) = Argb(Color.Lime))
             Next
         Next
 
+        ' The mirror lies upside down in the band below the image, under the band's gradient.
         Dim reflected As New MetroPicturebox()
         reflected.SetImageEffect(path, MetroPicturebox.ImageEffects.Reflection)
-        Assert.Equal(New Size(40, 120), reflected.Image.Size)
-        Assert.Equal(Argb(Color.Lime), Argb(DirectCast(reflected.Image, Bitmap).GetPixel(3, 3)))
+        Dim band = DirectCast(reflected.Image, Bitmap)
+        Assert.Equal(New Size(40, 120), band.Size)
+        Assert.Equal(Argb(Color.Lime), Argb(band.GetPixel(3, 3)))
+        Dim mirrored = band.GetPixel(3, 36), top = band.GetPixel(3, 23)
+        Assert.True(mirrored.G > mirrored.R AndAlso mirrored.G > mirrored.B AndAlso Argb(mirrored) <> Argb(Color.Lime), "green near the band's bottom left")
+        Assert.True(top.R > top.G, "red at the band's top left")
         IO.File.Delete(path)
     End Sub
 

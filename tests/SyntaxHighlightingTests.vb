@@ -31,13 +31,19 @@ Public Class SyntaxHighlightingTests
         Dim bold As New Font("Segoe UI", 9, FontStyle.Bold)
         For Each withFont In {False, True}
             Dim box As New RichTextBox With {.Text = "a[bc]d[ef]g"}
+            Dim involved As New RichTextBox With {.Text = "[bc]d[ef]g"}
             If withFont Then
                 SyntaxHighlighting.HighlightFromTo(box, "["c, "]"c, Color.Red, bold)
+                SyntaxHighlighting.HighlightFromTo(involved, "["c, "]"c, Color.Red, bold, True)
             Else
                 SyntaxHighlighting.HighlightFromTo(box, "["c, "]"c, Color.Red)
+                SyntaxHighlighting.HighlightFromTo(involved, "["c, "]"c, Color.Red, True)
             End If
             Dim coloured = Enumerable.Range(0, box.TextLength).Where(Function(i) ColourAt(box, i) = Color.Red).ToArray()
             Assert.Equal({1, 2, 3, 6, 7, 8}, coloured)
+            ' With bInvolveChars both chars of each pair are coloured, also for a pair at the start.
+            ' Mono reads the last char with the colour of the one before it, so "g" is left out.
+            Assert.Equal({0, 1, 2, 3, 5, 6, 7, 8}, Enumerable.Range(0, involved.TextLength - 1).Where(Function(i) ColourAt(involved, i) = Color.Red).ToArray())
             box.Select(2, 1)
             Assert.Equal(withFont, box.SelectionFont.Bold)
         Next

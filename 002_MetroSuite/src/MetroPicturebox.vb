@@ -561,7 +561,7 @@ Public Class MetroPicturebox
     ''' Returns a new bitmap and leaves the input untouched.
     ''' </summary>
     Private Function FlipImage(ByVal img As Image, Optional ByVal horizontally As Boolean = True) As Image
-        Dim bitmap As New Bitmap(img)
+        Dim bitmap As Bitmap = CType(img.Clone(), Bitmap)
         If horizontally Then
             bitmap.RotateFlip(RotateFlipType.RotateNoneFlipX)
         Else
@@ -721,9 +721,8 @@ Public Class MetroPicturebox
             Dim bm1 As Bitmap = CType(img, Bitmap)
             _g.DrawImage(bm1, 0, 0, img.Width, img.Height)
 
-            ' CType does not copy, so bm2 is img itself. RotateFlip turns the caller's image
-            ' upside down in place.
-            Dim bm2 As Bitmap = CType(img, Bitmap)
+            ' bm2 is a copy, so RotateFlip leaves the caller's image as it was.
+            Dim bm2 As Bitmap = CType(img.Clone(), Bitmap)
             bm2.RotateFlip(RotateFlipType.Rotate180FlipX)
             _g.DrawImage(bm2, 0, img.Height)
 

@@ -116,8 +116,8 @@ Public Class SyntaxHighlighting
 
                 If bInvolveChars = True Then
 
-                    s = rtb.Text.IndexOf(cStart) - 1
-                    e = rtb.Text.IndexOf(cEnd, s)
+                    s = rtb.Text.IndexOf(cStart)
+                    e = rtb.Text.IndexOf(cEnd, s) + 1
 
                 Else
 
@@ -128,23 +128,23 @@ Public Class SyntaxHighlighting
 
                 End If
 
-                ' If no end char follows a start char, e is -1 and the negative SelectionLength
-                ' throws. The Catch then ends the pass quietly, and the colours already set are
-                ' kept.
+                ' If no end char follows a start char, e is -1 (0 with bInvolveChars) and the
+                ' negative SelectionLength throws. The Catch then ends the pass quietly, and the
+                ' colours already set are kept.
                 Try
 
                     While s >= 0
                         rtb.SelectionStart = s
                         ' The selection runs from the start char up to, but not including, the end
                         ' char. Example: in "a[bc]d" with '[' and ']', s = 1 and e = 4, so "[bc"
-                        ' is coloured.
+                        ' is coloured. With bInvolveChars, e = 5 and "[bc]" is coloured.
                         rtb.SelectionLength = e - s
                         rtb.SelectionColor = cColor
 
                         If bInvolveChars = True Then
 
-                            s = rtb.Text.IndexOf(cStart, e) - 1
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s), -1)
+                            s = rtb.Text.IndexOf(cStart, e)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s) + 1, -1)
 
                         Else
 
@@ -190,8 +190,8 @@ Public Class SyntaxHighlighting
 
                 If bInvolveChars = True Then
 
-                    s = rtb.Text.IndexOf(cStart) - 1
-                    e = rtb.Text.IndexOf(cEnd, s)
+                    s = rtb.Text.IndexOf(cStart)
+                    e = rtb.Text.IndexOf(cEnd, s) + 1
 
                 Else
 
@@ -210,8 +210,8 @@ Public Class SyntaxHighlighting
 
                         If bInvolveChars = True Then
 
-                            s = rtb.Text.IndexOf(cStart, e) - 1
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s), -1)
+                            s = rtb.Text.IndexOf(cStart, e)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s) + 1, -1)
 
                         Else
 

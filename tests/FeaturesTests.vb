@@ -11,6 +11,8 @@ Public Class FeaturesTests
             Assert.NotNull(about.Controls.OfType(Of PictureBox)().Single().BackgroundImage)
             Assert.Contains(about.Controls.OfType(Of Label)(), Function(l) l.Text.Contains("www.vb-paradise.de") AndAlso l.Cursor Is Cursors.Hand)
             Dim close = about.Controls.OfType(Of MetroButton)().Single()
+            Assert.Equal(New Size(300, 480), about.Size)
+            Assert.True(about.ClientRectangle.Contains(close.Bounds), "the Close button lies inside the window")
             Assert.Equal(If(language = Features.Language.German, "Schließen", "Close"), close.Text)
             Raise(close, "OnClick", EventArgs.Empty)
             Assert.False(about.Visible)

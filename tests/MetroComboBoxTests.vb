@@ -3,8 +3,7 @@ Imports MetroSuite
 Public Class MetroComboBoxTests
 
     ''' <summary>
-    ''' The box as its OnPaint draws it. (Mono's DrawToBitmap also raises DrawItem for the box, and
-    ''' DrawItems resets the mouse state that the border shows.)
+    ''' The box as its OnPaint draws it.
     ''' </summary>
     Private Function PaintBox(ByVal combo As MetroComboBox) As Bitmap
         Dim bmp As New Bitmap(combo.Width, combo.Height)
@@ -26,6 +25,17 @@ Public Class MetroComboBoxTests
         Raise(combo, "OnMouseDown", Mouse(5, 5))
         Assert.Equal(0, combo.Expanded)
         Assert.False(raised(1))
+
+        ' Drawing the open list's items keeps it expanded; closing the list ends that.
+        combo.Items.Add("Eins")
+        Raise(combo, "OnMouseDown", Mouse(5, 5))
+        Using g = Graphics.FromImage(New Bitmap(60, 16))
+            Raise(combo, "OnDrawItem", New DrawItemEventArgs(g, combo.Font, New Rectangle(0, 0, 60, 16), 0, DrawItemState.None))
+        End Using
+        Assert.Equal(-1, combo.Expanded)
+        Raise(combo, "OnDropDownClosed", EventArgs.Empty)
+        Assert.Equal(0, combo.Expanded)
+        Assert.Equal({True, False, True, False}, raised)
     End Sub
 
     <Fact>

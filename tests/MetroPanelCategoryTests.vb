@@ -22,6 +22,12 @@ Public Class MetroPanelCategoryTests
     <Fact>
     Public Sub LightAndDarkSetTheirColoursAndCostumKeepsThem()
         For Each panel As Object In {New MetroPanelCategoryH(), New MetroPanelCategoryV()}
+            ' A new panel already has the Light border, and one sized to nothing still paints.
+            Assert.Equal(Argb(Color.FromArgb(98, 98, 98)), Argb(Snapshot(panel).GetPixel(panel.Width - 1, 50)))
+            panel.Width = 0
+            Using g = Graphics.FromImage(New Bitmap(1, 1))
+                Raise(panel, "OnPaint", New PaintEventArgs(g, Rectangle.Empty))
+            End Using
             panel.Style = Style.Dark
             Assert.Equal(Color.FromArgb(40, 40, 40), panel.BackColor)
             panel.ColorScheme.LineColor = Color.Red

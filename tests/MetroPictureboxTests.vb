@@ -38,6 +38,14 @@ Public Class MetroPictureboxTests
         picture.ImageMode = PictureBoxSizeMode.Normal
         look = Snapshot(picture)
         Assert.NotEqual(Argb(Color.Red), Argb(look.GetPixel(85, 85)))
+
+        ' Zoom fits a wide image into the frame with its proportions, and the control keeps its size.
+        picture.Image = New Bitmap(Square(20, Color.Red), 40, 20)
+        picture.ImageMode = PictureBoxSizeMode.Zoom
+        look = Snapshot(picture)
+        Assert.Equal(New Size(100, 100), picture.Size)
+        Assert.Equal(Argb(Color.Red), Argb(look.GetPixel(50, 50)))
+        Assert.NotEqual(Argb(Color.Red), Argb(look.GetPixel(50, 20)))
     End Sub
 
     <Fact>

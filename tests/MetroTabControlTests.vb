@@ -50,6 +50,17 @@ Public Class MetroTabControlTests
         Assert.True(tabs.TabPages(0).Controls(0).Visible)
         tabs.SelectedIndex = 1
         Assert.True(tabs.TabPages(1).Controls(0).Visible)
+
+        ' Deselecting and Selecting reach their handlers, and a cancelled change keeps the page.
+        Dim seen As New List(Of String)
+        AddHandler tabs.Deselecting, Sub(sender, e) seen.Add("Deselecting")
+        AddHandler tabs.Selecting, Sub(sender, e)
+                                       seen.Add("Selecting")
+                                       e.Cancel = True
+                                   End Sub
+        tabs.SelectedIndex = 0
+        Assert.Equal({"Deselecting", "Selecting"}, seen)
+        Assert.Same(tabs.TabPages(1), tabs.SelectedTab)
         form.Close()
     End Sub
 

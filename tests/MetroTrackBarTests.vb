@@ -53,8 +53,9 @@ Public Class MetroTrackBarTests
         Assert.False(track.UseSwitchBorders)
         Assert.Equal(Argb(track.ColorScheme.SwitchColor), Argb(Snapshot(track).GetPixel(99, 1)))
 
+        track.Size = New Size(350, 40)
         track.UseFixedSize = True
-        Assert.Equal((New Size(200, 20), 6), (track.Size, track.SwitchWidth))
+        Assert.Equal((New Size(350, 20), 6), (track.Size, track.SwitchWidth))
 
         track.Style = Style.Dark
         Assert.Equal(Color.FromArgb(51, 51, 51), track.ColorScheme.SwitchColor)

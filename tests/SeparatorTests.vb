@@ -29,6 +29,8 @@ Public Class SeparatorTests
         Assert.Equal(Argb(Color.White), Argb(look.GetPixel(1, 50)))
         line.Orientation = Separator.enmOrientation.Horizontal
         Assert.Equal(New Size(200, 2), line.Size)
+        line.Orientation = Separator.enmOrientation.Horizontal
+        Assert.Equal(New Size(200, 2), line.Size)
     End Sub
 
 End Class

@@ -46,6 +46,11 @@ Public Class SyntaxHighlightingTests
             Assert.Equal({0, 1, 2, 3, 5, 6, 7, 8}, Enumerable.Range(0, involved.TextLength - 1).Where(Function(i) ColourAt(involved, i) = Color.Red).ToArray())
             box.Select(2, 1)
             Assert.Equal(withFont, box.SelectionFont.Bold)
+
+            ' The same char as start and end, such as a quote mark, pairs each opening with the next.
+            Dim quoted As New RichTextBox With {.Text = "a ""b"" c ""d"" e"}
+            If withFont Then SyntaxHighlighting.HighlightFromTo(quoted, """"c, """"c, Color.Red, bold) Else SyntaxHighlighting.HighlightFromTo(quoted, """"c, """"c, Color.Red)
+            Assert.Equal({2, 3, 8, 9}, Enumerable.Range(0, quoted.TextLength).Where(Function(i) ColourAt(quoted, i) = Color.Red).ToArray())
         Next
 
         Dim unclosed As New RichTextBox With {.Text = "a[bc"}

@@ -21,7 +21,9 @@ Public Class Form2
         Catch ex As Exception
 
         End Try
-        ' Closes even if deletion failed, because the Try above swallows every error.
+        ' The Try above swallows every error, so a file that is still there is reported before
+        ' the dialog closes.
+        If IO.File.Exists(TextBox1.Text) Then MsgBox("Virusul nu a putut fi sters!", MsgBoxStyle.Exclamation)
         Me.Close()
     End Sub
 End Class

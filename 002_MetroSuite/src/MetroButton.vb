@@ -72,7 +72,7 @@ Imports Microsoft.VisualBasic
 #Region "Eigene Klassen"
 
     'Eine Eigenschaft, die alle Farb-Eigenschaften enthält.
-    <Browsable(True), Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält."), [ReadOnly](False), TypeConverterAttribute(GetType(ExpandableObjectConverter)), CategoryAttribute("Appearance")> Public Property ColorScheme As MainColorScheme
+    <Browsable(True), Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält."), [ReadOnly](False), TypeConverterAttribute(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content), CategoryAttribute("Appearance")> Public Property ColorScheme As MainColorScheme
 
     'Eine Klasse, die alle Farben enthält.
     Public Class MainColorScheme

@@ -73,7 +73,7 @@ Public Class MetroComboBox
 
     <Category("Appearance")> _
     <Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält.")> _
-    <TypeConverter(GetType(ExpandableObjectConverter))> _
+    <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
     <Browsable(True)> <[ReadOnly](False)> _
     Public Property ColorScheme() As MainColorScheme
 
@@ -172,12 +172,16 @@ Public Class MetroComboBox
             e.Graphics.DrawString(GetItemText(Items(e.Index)), e.Font, New SolidBrush(Me.ForeColor), e.Bounds)
         Catch
         End Try
+    End Sub
 
-        ' DrawItem runs once per item drawn, so this reset and ExpandedChanged(False) happen once
-        ' for each item painted.
+    ''' <summary>
+    ''' Once the list closes, the box is no longer expanded and the mouse state is reset.
+    ''' </summary>
+    Protected Overrides Sub OnDropDownClosed(e As System.EventArgs)
         _CurrentState = MouseState.None
         _Expanded = False
         RaiseEvent ExpandedChanged(False)
+        MyBase.OnDropDownClosed(e)
     End Sub
 
     Protected Overrides Sub OnPaint(e As System.Windows.Forms.PaintEventArgs)
@@ -207,7 +211,7 @@ Public Class MetroComboBox
         Catch
         End Try
 
-        e.Graphics.DrawImage(B.Clone(), 0, 0, Me.Width, Me.Height)
+        e.Graphics.DrawImage(B, 0, 0, Me.Width, Me.Height)
         G.Dispose()
         B.Dispose()
 

@@ -28,10 +28,9 @@ Public Class MetroControlBox
         Normal
     End Enum
     ''' <summary>
-    ''' This field has no initializer, so it starts at the first member, Maximized. Until a click
-    ''' sets Normal, OnPaint draws the maxn outline rather than the max outline.
+    ''' A form opens in its normal state, so OnPaint starts with the max outline.
     ''' </summary>
-    Private WindowState As WindowsState
+    Private WindowState As WindowsState = WindowsState.Normal
 
     Private Enum MouseStateCB
         None
@@ -157,7 +156,7 @@ Public Class MetroControlBox
 #End Region
 
 #Region " ColorScheme "
-    <Browsable(True), [ReadOnly](False), Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält."), Category("Appearance"), TypeConverter(GetType(ExpandableObjectConverter))> _
+    <Browsable(True), [ReadOnly](False), Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält."), Category("Appearance"), TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
     Public Property ColorScheme() As MainColorScheme = New MainColorScheme()
 
     ''' <summary>

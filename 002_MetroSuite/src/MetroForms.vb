@@ -193,8 +193,8 @@ Public Class Features
         End Sub
 
         ''' <summary>
-        ''' Base SetBoundsCore is never called, so position and size changes routed through this
-        ''' method are dropped. This is what holds the window fixed.
+        ''' Base SetBoundsCore always gets 300 x 480, so a size change routed through this method
+        ''' cannot resize the window. This is what holds the window fixed.
         ''' </summary>
         Protected Overrides Sub SetBoundsCore(ByVal x As Integer, ByVal y As Integer,
                                               ByVal width As Integer, ByVal height As Integer,
@@ -202,6 +202,7 @@ Public Class Features
 
 #Region "Verhindere manuelle vergrößerung bzw. steuerung über die API (Vorsicht)"
 #If True Then
+            MyBase.SetBoundsCore(x, y, 300, 480, specified)
             Return
 #End If
 #End Region
@@ -337,6 +338,7 @@ Public Class Features
 
 #Region "Verhindere manuelle vergrößerung bzw. steuerung über die API (Vorsicht)"
 #If True Then
+            MyBase.SetBoundsCore(x, y, 300, 480, specified)
             Return
 #End If
 #End Region

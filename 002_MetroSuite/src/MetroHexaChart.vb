@@ -127,6 +127,7 @@ Partial Public Class MetroHexaChart
         Dim drawPoints As New List(Of Point)
         Dim drawPoints2 As New List(Of Point)
         Dim drawPoints3 As New List(Of Point)
+        Dim structurePen As New Pen(ColorScheme._InnerStructureColor, _HexagonLineWidth - 2), pointPen As New Pen(ColorScheme._OuterPointsColor, 2)
         _DescriptionRects.Clear()
         For i = 0 To 5
             Dim Pi As Point = GetPointOnLine(mid, points(i), 33)
@@ -135,7 +136,7 @@ Partial Public Class MetroHexaChart
             Pi = GetPointOnLine(mid, points(i), 66)
             drawPoints2.Add(Pi)
 
-            If _DrawInnerStructure Then g.DrawLine(New Pen(ColorScheme._InnerStructureColor, _HexagonLineWidth - 2), mid, points(i))
+            If _DrawInnerStructure Then g.DrawLine(structurePen, mid, points(i))
 
 
             Pi = GetPointOnLine(mid, points(i), 115)
@@ -148,7 +149,7 @@ Partial Public Class MetroHexaChart
             ' tooltip is easy to reach.
             _DescriptionRects.Add(New Rectangle(_point.X - 5, _point.Y - 5, 10, 10))
             If _DrawOuterPoints Then
-                g.DrawEllipse(New Pen(ColorScheme._OuterPointsColor, 2), New Rectangle(_point.X - 1, _point.Y - 1, 1, 1))
+                g.DrawEllipse(pointPen, New Rectangle(_point.X - 1, _point.Y - 1, 1, 1))
             End If
 
         Next
@@ -156,9 +157,10 @@ Partial Public Class MetroHexaChart
         If _DrawInnerStructure Then
             Dim pointsArray() As Point = drawPoints2.ToArray
             Dim pointArray() As Point = drawPoints.ToArray
-            g.DrawPolygon(New Pen(ColorScheme._InnerStructureColor, _HexagonLineWidth - 2), pointArray)
-            g.DrawPolygon(New Pen(ColorScheme._InnerStructureColor, _HexagonLineWidth - 2), pointsArray)
+            g.DrawPolygon(structurePen, pointArray)
+            g.DrawPolygon(structurePen, pointsArray)
         End If
+        structurePen.Dispose() : pointPen.Dispose()
 
 
     End Sub

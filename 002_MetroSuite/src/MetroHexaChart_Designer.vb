@@ -85,7 +85,7 @@ Partial Public Class MetroHexaChart
     ''' </summary>
     <ComponentModel.Browsable(True)> _
     <ComponentModel.Category("Appearance")> _
-    <ComponentModel.TypeConverter(GetType(ComponentModel.ExpandableObjectConverter))> _
+    <ComponentModel.TypeConverter(GetType(ComponentModel.ExpandableObjectConverter)), ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Content)> _
     <ComponentModel.Description("Beeinhaltet alle Design-Eigenschaften.")> _
     <ComponentModel.ReadOnly(False)> _
     Public Property ColorScheme() As MainColorScheme = New MainColorScheme()

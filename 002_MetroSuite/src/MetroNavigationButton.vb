@@ -44,7 +44,7 @@ Public Class MetroNavigationButton
     <Category("Appearance")> _
      <[ReadOnly](False)> _
      <Browsable(True)> _
-     <TypeConverter(GetType(ExpandableObjectConverter))> _
+     <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
      <Description("Beeinhaltet alle Design-Eigenschaften.")> _
      Public Property ColorScheme() As MainColorScheme
         Get

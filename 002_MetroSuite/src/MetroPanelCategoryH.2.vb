@@ -80,14 +80,18 @@ Public Class MetroPanelCategoryH
         ' positions pair with the three colors set above. Equal colors give a flat fill.
         myBlend.Positions = New Single() {0F, 0.5F, 1F}
         ' LinearGradientBrush throws ArgumentException when the width or height of myRec is 0, so
-        ' painting fails on a control sized to zero in either direction. The two black colors are
-        ' only placeholders that InterpolationColors replaces.
-        Dim myLinear As New LinearGradientBrush(myRec, Color.Black, Color.Black, CSng(0.0F)) With {.InterpolationColors = myBlend}
-        g.FillRectangle(myLinear, myRec)
+        ' a control sized to zero in either direction gets no fill. The two black colors are only
+        ' placeholders that InterpolationColors replaces.
+        If myRec.Width > 0 AndAlso myRec.Height > 0 Then
+            Dim myLinear As New LinearGradientBrush(myRec, Color.Black, Color.Black, CSng(0.0F)) With {.InterpolationColors = myBlend}
+            g.FillRectangle(myLinear, myRec)
+            myLinear.Dispose()
+        End If
         Dim linePen As New Pen(ColorScheme.LineColor, LineSize)
         ' The pen is centered on y = 1, so with LineSize 4 it covers about y = -1 to 3 and its top
         ' half is clipped.
         g.DrawLine(linePen, 1, 1, Me.Width - 1, 1)
+        linePen.Dispose()
         g.DrawString(TextHeadline, HeadlineFont, New SolidBrush(Me.ForeColor), New Point(8, 5))
         ' With the default 275 x 64 size, the subline box is 250 x 14 at (12, 35), enough for
         ' about one line in the 9 pt font.
@@ -115,8 +119,7 @@ Public Class MetroPanelCategoryH
 
 #Region "Properties"
     ''' <summary>
-    ''' Until Style is assigned, only _LineColor has a value; the other scheme colors stay
-    ''' Color.Empty, which has alpha 0 and draws nothing.
+    ''' Only _LineColor has an initializer; the constructor assigns Style to set the other colors.
     ''' </summary>
     Private _colorScheme As New MainColorScheme()
     Private _style As Style = Style.Light
@@ -131,7 +134,7 @@ Public Class MetroPanelCategoryH
     ''' ExpandableObjectConverter lets the designer expand the scheme and edit each color
     ''' separately.
     ''' </summary>
-    <Description("Hier finden Sie alle Design-Properties"), [ReadOnly](False), TypeConverter(GetType(ExpandableObjectConverter))>
+    <Description("Hier finden Sie alle Design-Properties"), [ReadOnly](False), TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
     Public Property ColorScheme As MainColorScheme
         Get
             Return _colorScheme
@@ -203,6 +206,8 @@ Public Class MetroPanelCategoryH
         Me.DoubleBuffered = True
         Me.Size = New Size(275, 64)
         Me.LineSize = 4
+        ' The setter writes the Light colours that the scheme fields have no initializers for.
+        Me.Style = Style.Light
     End Sub
 
     <Description("Setzt das Design.")>
@@ -291,6 +296,7 @@ Public Class MetroPanelCategoryH
         End Get
         Set(ByVal value As Font)
             _headlineFont = value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -301,6 +307,7 @@ Public Class MetroPanelCategoryH
         End Get
         Set(ByVal value As Font)
             _subTextFont = value
+            Me.Invalidate()
         End Set
     End Property
 #End Region

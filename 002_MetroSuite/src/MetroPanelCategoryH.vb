@@ -127,7 +127,7 @@ Public Class MetroPanelCategoryHDesigner
         Get
             ' Moveable or'd with AllSizeable allows dragging and resizing from every edge and
             ' corner.
-            Dim selectionRules__1 As SelectionRules = System.Windows.Forms.Design.SelectionRules.Moveable
+            Dim selectionRules__1 As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
             selectionRules__1 = selectionRules__1 Or System.Windows.Forms.Design.SelectionRules.AllSizeable
             Return selectionRules__1
         End Get

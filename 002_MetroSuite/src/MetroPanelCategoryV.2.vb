@@ -19,6 +19,8 @@ Public Class MetroPanelCategoryV
         Me.Size = New Size(275, 64)
         ' Set through the property so the value is stored in _LineSize and a repaint is requested.
         Me.LineSize = 4
+        ' The setter writes the Light colours that the scheme fields have no initializers for.
+        Me.Style = Style.Light
     End Sub
 
     Private State As MouseState = MouseState.None
@@ -77,15 +79,20 @@ Public Class MetroPanelCategoryV
 
         ' The black end colours are replaced by InterpolationColors; angle 0 runs the blend left
         ' to right.
-        BrushBackground = New LinearGradientBrush(ClientRct, Color.Black, Color.Black, 0.0F)
-        BrushBackground.InterpolationColors = cb
-        G.FillRectangle(BrushBackground, ClientRct)
+        ' The brush cannot be made for a zero width or height, where there is nothing to fill.
+        If Width > 0 AndAlso Height > 0 Then
+            BrushBackground = New LinearGradientBrush(ClientRct, Color.Black, Color.Black, 0.0F)
+            BrushBackground.InterpolationColors = cb
+            G.FillRectangle(BrushBackground, ClientRct)
+            BrushBackground.Dispose()
+        End If
 
         Dim MainLine As Pen = New Pen(ColorScheme._LineColor, LineSize)
 
         ' The pen is centred on x = 1, so with LineSize 4 it covers x = -1 to 3 and the part left
         ' of 0 is clipped.
         G.DrawLine(MainLine, 1, 1, 1, Height - 1)
+        MainLine.Dispose()
         G.DrawString(Me.TextHeadline, HeadlineFont, New SolidBrush(Me.ForeColor), New Point(8, 5))
         ' With the default 275 x 64 size the subline box is 250 wide and 14 high from y = 35; text
         ' wraps inside it.
@@ -162,7 +169,7 @@ Public Class MetroPanelCategoryV
     ''' The expandable converter lets the designer open the nested colour properties in the property
     ''' grid.
     ''' </summary>
-    <TypeConverter(GetType(ExpandableObjectConverter)), [ReadOnly](False), Description("Hier finden Sie alle Design-Properties")> _
+    <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content), [ReadOnly](False), Description("Hier finden Sie alle Design-Properties")> _
     Public Property ColorScheme As New MainColorScheme
 
     <Description("Setzt das Design.")> _
@@ -202,8 +209,7 @@ Public Class MetroPanelCategoryV
         End Set
     End Property
     ''' <summary>
-    ''' The initializer does not run the setter, so the scheme colours without initializers stay
-    ''' Color.Empty until Style is assigned.
+    ''' The initializer does not run the setter; the constructor assigns Style to set the colours.
     ''' </summary>
     Private _Style As Style = Style.Light
 
@@ -258,8 +264,8 @@ Public Class MetroPanelCategoryV
             Return _HeadlineFont
         End Get
         Set(value As Font)
-            ' No Invalidate here, so the new font shows at the next repaint.
             _HeadlineFont = value
+            Invalidate()
         End Set
     End Property
     Private _HeadlineFont As New Font("Segoe UI", 14)
@@ -271,6 +277,7 @@ Public Class MetroPanelCategoryV
         End Get
         Set(value As Font)
             _SubtextFont = value
+            Invalidate()
         End Set
     End Property
     Private _SubtextFont As New Font("Segoe UI", 9)

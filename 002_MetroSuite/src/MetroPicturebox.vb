@@ -184,7 +184,7 @@ Public Class MetroPicturebox
 
     <Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält.")>
     <Browsable(True)>
-    <TypeConverter(GetType(ExpandableObjectConverter))>
+    <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
     <Category("Appearance")>
     <[ReadOnly](False)>
     Public Property ColorScheme As MainColorScheme = New MainColorScheme()
@@ -399,7 +399,7 @@ Public Class MetroPicturebox
         End Set
     End Property
 
-    <DefaultValue(50)>
+    <DefaultValue(38)>
     <Browsable(True)>
     <Description("Setzt die Stärke der Feder für den Leuchteffekt.")>
     <Category("Appearance")>
@@ -475,6 +475,7 @@ Public Class MetroPicturebox
             _Image = UseImageEffect(effect)
 
         End If
+        Invalidate()
 
     End Sub
 
@@ -516,11 +517,10 @@ Public Class MetroPicturebox
 
         Select Case mode
 
-            Case PictureBoxSizeMode.Zoom
+            Case PictureBoxSizeMode.AutoSize
                 g.DrawImage(i, rclient)
-                ' Fills the area without keeping the aspect ratio. It also sets the control Size
-                ' to the image's pixel size from inside paint, which raises OnResize and another
-                ' repaint.
+                ' Sets the control Size to the image's pixel size from inside paint, which raises
+                ' OnResize and another repaint.
                 _ImageLocation = rclient.Location : Size = New Size(_Image.Width, _Image.Height)
 
             Case PictureBoxSizeMode.StretchImage
@@ -544,7 +544,7 @@ Public Class MetroPicturebox
                 g.DrawImageUnscaled(i, New Point(rclient.X, rclient.Y))
                 _ImageLocation = rclient.Location
 
-            Case PictureBoxSizeMode.AutoSize
+            Case PictureBoxSizeMode.Zoom
                 ' Stretch is True, so the image is always fitted to the area with its aspect ratio
                 ' kept.
                 Dim dims As Size = Me.ZoomImage(i.Size.Width, i.Size.Height, rclient.Width, rclient.Height, True)
@@ -671,7 +671,7 @@ Public Class MetroPicturebox
         ' corner is implied.
         ReDim Preserve pts(2)
         gr.DrawImage(bmp, pts)
-
+        gr.Dispose() : bmp.Dispose()
 
         Return cnv
     End Function
@@ -789,6 +789,7 @@ Public Class MetroPicturebox
                     g.DrawPath(pn, gp)
                 End Using
             Next
+            g.Dispose()
             Return bmp
 
         End Using
@@ -809,6 +810,7 @@ Public Class MetroPicturebox
 
 
         If _DrawBoxGlow Then g.DrawImage(c, 0, 0)
+        c.Dispose()
         ' Everything after this point is clipped to the frame: the picture, the animated glow, the
         ' caption and the borders. Paint handlers run with the same clip.
         g.SetClip(r1)
@@ -822,9 +824,9 @@ Public Class MetroPicturebox
             ' picture. FadeBitmap scales it by the current animation value.
             If _DoGlowAnimation Then
                 r3 = New Rectangle(10, Me.Height - (20 + Me._TextboxHeight), Me.Width - 20, 1)
-                c = CreateOuterGlow(g, r3, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
-                c = FadeBitmap(c, _curVal)
-                g.DrawImage(c, 0, 0)
+                Dim glow As Image = CreateOuterGlow(g, r3, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
+                c = FadeBitmap(glow, _curVal) : glow.Dispose()
+                g.DrawImage(c, 0, 0) : c.Dispose()
             End If
 
             ' The fill runs 20 px past the frame, and the clip cuts it off.
@@ -847,9 +849,9 @@ Public Class MetroPicturebox
                 ' A 1 px line on the bottom edge of the frame. Only the part inside the clip
                 ' shows.
                 r4 = New Rectangle(10, Me.Height - 10, Me.Width - 20, 1)
-                c = CreateOuterGlow(g, r4, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
-                c = FadeBitmap(c, _curVal)
-                g.DrawImage(c, 0, 0)
+                Dim glow As Image = CreateOuterGlow(g, r4, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
+                c = FadeBitmap(glow, _curVal) : glow.Dispose()
+                g.DrawImage(c, 0, 0) : c.Dispose()
             End If
 
         End If
@@ -874,7 +876,8 @@ Public Class MetroPicturebox
             ForeColor = ColorScheme._GlowAnimationColor
         End If
 
-        If _DoGlowAnimation Then T.Start()
+        ' A fade-out still running turns back into a fade-in.
+        If _DoGlowAnimation Then _GlowIsVisible = False : T.Start()
         MyBase.OnMouseEnter(e)
     End Sub
 

@@ -154,7 +154,7 @@ Public Class MetroSwitch
     <Browsable(True)>
     <[ReadOnly](False)>
     <Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält.")>
-    <TypeConverter(GetType(ExpandableObjectConverter))>
+    <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
     Public Property ColorScheme As New MainColorScheme
 
     <Category("Behavior")>
@@ -421,6 +421,8 @@ Public Class MetroSwitch
         Dim innerRectCenterMeasurements = New Size((Width - 6), (Height - 6))
 
         Dim SwitchBrush = New SolidBrush(Color.FromArgb(ColorScheme.ColorSwitch.ToArgb()))
+        Dim SwitchPen As New Pen(ColorScheme.BorderColorSwitch), BorderPen As New Pen(ColorScheme.BorderColor)
+        Dim LeftBrush As New SolidBrush(ColorScheme.ColorLeft), RightBrush As New SolidBrush(ColorScheme.ColorRight), FillBrush As New SolidBrush(ColorScheme.FillColor)
 
         Dim outerRect = New Rectangle(New Point(2, 2), innerRectMeasurements)
         Dim innerRectCenter = New Rectangle(New Point(3, 3), innerRectCenterMeasurements)
@@ -441,63 +443,64 @@ Public Class MetroSwitch
         ' Order matters: background, outer border, track fill, then the knob and its outline, so
         ' the knob covers the track.
         g.Clear(ColorScheme._BackColor)
-        g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColor)), outerRect)
+        g.DrawRectangle(BorderPen, outerRect)
         ' Left and Right fill the track with ColorLeft or ColorRight, and Middle with FillColor.
         If Status = CurrentStatus.Left Then
             If UseFixedSwitchSize = True Then
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorLeft), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), baseSwitchRound)
+                g.FillRectangle(LeftBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, baseSwitchRound)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), baseSwitchRound)
+                    g.DrawRectangle(SwitchPen, baseSwitchRound)
                 End If
 
             ElseIf UseFixedSwitchSize = False Then
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorLeft), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), threeParts)
+                g.FillRectangle(LeftBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, threeParts)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), threeParts)
+                    g.DrawRectangle(SwitchPen, threeParts)
                 End If
             End If
 
         ElseIf Status = CurrentStatus.Right Then
             If UseFixedSwitchSize = True Then
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorRight), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), rightSwitchRound)
+                g.FillRectangle(RightBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, rightSwitchRound)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), rightSwitchRound)
+                    g.DrawRectangle(SwitchPen, rightSwitchRound)
                 End If
 
             ElseIf UseFixedSwitchSize = False Then
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorRight), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), innerRectThreeParts)
+                g.FillRectangle(RightBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, innerRectThreeParts)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), innerRectThreeParts)
+                    g.DrawRectangle(SwitchPen, innerRectThreeParts)
                 End If
             End If
 
         ElseIf Status = CurrentStatus.Middle Then
             If UseFixedSwitchSize = True Then
-                g.FillRectangle(New SolidBrush(ColorScheme.FillColor), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), middleSwitchRound)
+                g.FillRectangle(FillBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, middleSwitchRound)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), middleSwitchRound)
+                    g.DrawRectangle(SwitchPen, middleSwitchRound)
                 End If
 
             ElseIf UseFixedSwitchSize = False Then
-                g.FillRectangle(New SolidBrush(ColorScheme.FillColor), innerRectCenter)
-                g.FillRectangle(New SolidBrush(ColorScheme.ColorSwitch), middleSwitchSquare)
+                g.FillRectangle(FillBrush, innerRectCenter)
+                g.FillRectangle(SwitchBrush, middleSwitchSquare)
 
                 If UseSwitchBorders = True Then
-                    g.DrawRectangle(New Pen(New SolidBrush(ColorScheme.BorderColorSwitch)), middleSwitchSquare)
+                    g.DrawRectangle(SwitchPen, middleSwitchSquare)
                 End If
 
             End If
         End If
+        SwitchBrush.Dispose() : SwitchPen.Dispose() : BorderPen.Dispose() : LeftBrush.Dispose() : RightBrush.Dispose() : FillBrush.Dispose()
 
         MyBase.OnPaint(e)
     End Sub

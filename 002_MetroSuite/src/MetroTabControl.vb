@@ -33,7 +33,7 @@ Public Class MetroTabControl
     Private _Style As eStyle = eStyle.Light
 
     <Description("Eine Ober-Eigenschaft, die alle Farbeigenschaften enthält."), Browsable(True), _
-        [ReadOnly](False), Category("Appearance"), TypeConverter(GetType(ExpandableObjectConverter))> _
+        [ReadOnly](False), Category("Appearance"), TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
     Public Property ColorScheme() As MainColorScheme
         Get
             Return _ColorScheme
@@ -466,7 +466,7 @@ Public Class MetroTabControl
         G.FillRectangle(New SolidBrush(ColorScheme._BlendColor1), New Rectangle(0, 0, ItemSize.Height + 4, Height))
         ' With left alignment ItemSize.Height is the width of the tab strip. The default of 120
         ' gives a 124 px filled strip and a separator at x = 123.
-        G.DrawLine(New Pen(ColorScheme.LineColor), New Point(ItemSize.Height + 3, 0), New Point(ItemSize.Height + 3, 999))
+        G.DrawLine(New Pen(ColorScheme.LineColor), New Point(ItemSize.Height + 3, 0), New Point(ItemSize.Height + 3, Height))
 
         For i As Integer = 0 To TabCount - 1
 
@@ -605,7 +605,7 @@ Public Class MetroTabControl
 
         Next i
 
-        e.Graphics.DrawImage(B.Clone(), 0, 0)
+        e.Graphics.DrawImage(B, 0, 0)
 
         G.Dispose() : B.Dispose()
 
@@ -646,6 +646,7 @@ Public Class MetroTabControl
             X = Control1.Width
             G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
             G.DrawImage(B2, New Rectangle(X - Control2.Width, 0, Control2.Width, Control2.Height))
+            G.Dispose() : B.Dispose() : B2.Dispose()
             SelectedTab = Control2
             For Each _Control As Control In Control2.Controls
                 _Control.Show()
@@ -661,9 +662,11 @@ Public Class MetroTabControl
     End Sub
 
     Protected Overrides Sub OnSelecting(ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
+        ' Selecting handlers run first; a change they cancel is not animated.
+        MyBase.OnSelecting(e)
 
         Try
-            If DoAnimation = True Then
+            If DoAnimation = True AndAlso Not e.Cancel Then
 
                 ' A higher target index slides the old page out to the left. A lower or equal one
                 ' slides it out to the right.
@@ -686,6 +689,7 @@ Public Class MetroTabControl
     ''' on.
     ''' </summary>
     Protected Overrides Sub OnDeselecting(ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
+        MyBase.OnDeselecting(e)
         Try
 
             If DoAnimation = True Then
@@ -721,6 +725,7 @@ Public Class MetroTabControl
             X = -Control1.Width
             G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
             G.DrawImage(B2, New Rectangle(X + Control2.Width, 0, Control2.Width, Control2.Height))
+            G.Dispose() : B.Dispose() : B2.Dispose()
 
             ' Tabwechsel
             SelectedTab = Control2

@@ -123,7 +123,7 @@ Public Property Style() As MetroTabControl.eStyle
             Return _tab.Style
         End Get
         Set(ByVal value As MetroTabControl.eStyle)
-            _tab.Style = value
+            TypeDescriptor.GetProperties(_tab)("Style").SetValue(_tab, value)
         End Set
     End Property
 
@@ -183,7 +183,7 @@ Public Class MetroTabControlDesigner
         Get
             ' Moveable combined with AllSizeable lets the control be dragged and resized from
             ' every edge.
-            Dim selectionRules__1 As SelectionRules = SelectionRules.Moveable
+            Dim selectionRules__1 As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
 
             selectionRules__1 = selectionRules__1 Or SelectionRules.AllSizeable
 

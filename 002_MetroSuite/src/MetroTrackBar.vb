@@ -178,12 +178,14 @@ Public Class MetroTrackBar
             End If
 
         End If
+        lPen.Dispose() : rPen.Dispose() : leftBrush.Dispose() : rightBrush.Dispose() : switchBrush.Dispose()
     End Sub
 
     ''' <summary>
-    ''' ExpandableObjectConverter lets the property grid open the three colours in place.
+    ''' ExpandableObjectConverter lets the property grid open the three colours in place, and
+    ''' Content makes the designer save each of them.
     ''' </summary>
-    <ReadOnlyAttribute(False), _
+    <ReadOnlyAttribute(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Content), _
     TypeConverterAttribute(GetType(ExpandableObjectConverter)), _
     Description("Hier finden Sie alle Design-Properties")> _
     Public Property ColorScheme() As MainColorScheme = New MainColorScheme
@@ -305,7 +307,8 @@ Public Class MetroTrackBar
         Set(ByVal Value As Boolean)
             If Value = True Then
                 ' Setting Size raises SizeChanged, so OnResize runs here with the old sliderWidth.
-                Me.Size = New Size(200, 20)
+                ' Only the height is fixed; the width stays as it was set.
+                Me.Size = New Size(Me.Width, 20)
                 sliderWidth = 6
                 Me.UseSwitchBorders = True
             ElseIf Value = False Then
@@ -423,7 +426,7 @@ Public Class MetroTrackBarDesigner
     End Property
     Public Overrides ReadOnly Property SelectionRules() As System.Windows.Forms.Design.SelectionRules
         Get
-            Dim rules As SelectionRules = SelectionRules.Moveable
+            Dim rules As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
             ' In fixed mode the designer allows only horizontal resizing.
             If Me.TrackBar.UseFixedSize Then
                 rules = CType((rules Or SelectionRules.LeftSizeable Or _

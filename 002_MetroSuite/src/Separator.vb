@@ -41,14 +41,16 @@ Imports System.Windows.Forms
     End Sub
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(e)
-        Select Case Me.Orientation
-            Case enmOrientation.Horizontal
-                e.Graphics.DrawLine(New Pen(Me.ColorScheme.Color1), 0, 0, Me.Width, 0)
-                e.Graphics.DrawLine(New Pen(Me.ColorScheme.Color2), 0, 1, Me.Width, 1)
-            Case Else
-                e.Graphics.DrawLine(New Pen(Me.ColorScheme.Color1), 0, 0, 0, Me.Height)
-                e.Graphics.DrawLine(New Pen(Me.ColorScheme.Color2), 1, 0, 1, Me.Height)
-        End Select
+        Using pen1 As New Pen(Me.ColorScheme.Color1), pen2 As New Pen(Me.ColorScheme.Color2)
+            Select Case Me.Orientation
+                Case enmOrientation.Horizontal
+                    e.Graphics.DrawLine(pen1, 0, 0, Me.Width, 0)
+                    e.Graphics.DrawLine(pen2, 0, 1, Me.Width, 1)
+                Case Else
+                    e.Graphics.DrawLine(pen1, 0, 0, 0, Me.Height)
+                    e.Graphics.DrawLine(pen2, 1, 0, 1, Me.Height)
+            End Select
+        End Using
     End Sub
 #End Region
 
@@ -58,7 +60,7 @@ Imports System.Windows.Forms
     ''' </summary>
     <Description("Hier finden Sie alle Design-Properties")> _
     <[ReadOnly](False)> _
-    <TypeConverter(GetType(ExpandableObjectConverter))> _
+    <TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
     Public Property ColorScheme() As MainColorScheme
         Get
             Return Me._ColorScheme
@@ -81,7 +83,8 @@ Imports System.Windows.Forms
         Set(ByVal value As enmOrientation)
             ' The field must change before the size does. Otherwise OnResize would still apply the
             ' old orientation and clamp the new length back to 2. For example, 200x2 becomes
-            ' 2x200, and back again.
+            ' 2x200, and back again. The orientation it already has leaves the size as it is.
+            If value = Me._Orientation Then Exit Property
             Me._Orientation = value
             Select Case value
                 Case Separator.enmOrientation.Horizontal

@@ -47,7 +47,7 @@ Public Class SeparatorActionList
             Return Me.m_Root.Orientation
         End Get
         Set(ByVal value As Separator.enmOrientation)
-            Me.m_Root.Orientation = value
+            TypeDescriptor.GetProperties(Me.m_Root)("Orientation").SetValue(Me.m_Root, value)
         End Set
     End Property
 
@@ -56,7 +56,7 @@ Public Class SeparatorActionList
             Return Me.m_Root.Style
         End Get
         Set(ByVal value As eStyle)
-            Me.m_Root.Style = value
+            TypeDescriptor.GetProperties(Me.m_Root)("Style").SetValue(Me.m_Root, value)
         End Set
     End Property
 

@@ -32,7 +32,7 @@ Public Class SeparatorDesigner
     Public Overrides ReadOnly Property SelectionRules() As System.Windows.Forms.Design.SelectionRules
         Get
             Dim rules As System.Windows.Forms.Design.SelectionRules
-            rules = System.Windows.Forms.Design.SelectionRules.Moveable
+            rules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
             Select Case Me.Hoster.Orientation
                 Case Separator.enmOrientation.Horizontal
                     rules = rules Or System.Windows.Forms.Design.SelectionRules.LeftSizeable Or System.Windows.Forms.Design.SelectionRules.RightSizeable

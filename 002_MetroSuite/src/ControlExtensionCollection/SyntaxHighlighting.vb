@@ -117,14 +117,14 @@ Public Class SyntaxHighlighting
                 If bInvolveChars = True Then
 
                     s = rtb.Text.IndexOf(cStart)
-                    e = rtb.Text.IndexOf(cEnd, s) + 1
+                    e = rtb.Text.IndexOf(cEnd, s + 1) + 1
 
                 Else
 
-                    ' e is searched from s onward, so an end char before the first start char is
-                    ' skipped. If cStart equals cEnd, e equals s and the selection is empty.
+                    ' e is searched after s, so an end char before the first start char is skipped,
+                    ' and a start char that equals cEnd (a quote mark) is not taken as its own end.
                     s = rtb.Text.IndexOf(cStart)
-                    e = rtb.Text.IndexOf(cEnd, s)
+                    e = rtb.Text.IndexOf(cEnd, s + 1)
 
                 End If
 
@@ -144,15 +144,15 @@ Public Class SyntaxHighlighting
                         If bInvolveChars = True Then
 
                             s = rtb.Text.IndexOf(cStart, e)
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s) + 1, -1)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s + 1) + 1, -1)
 
                         Else
 
-                            ' The next search begins at the previous end char, so pairs are
+                            ' The next search begins after the previous end char, so pairs are
                             ' handled left to right without overlap. The loop ends once no further
                             ' start char is found.
-                            s = rtb.Text.IndexOf(cStart, e)
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s), -1)
+                            s = rtb.Text.IndexOf(cStart, e + 1)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s + 1), -1)
 
                         End If
 
@@ -191,12 +191,12 @@ Public Class SyntaxHighlighting
                 If bInvolveChars = True Then
 
                     s = rtb.Text.IndexOf(cStart)
-                    e = rtb.Text.IndexOf(cEnd, s) + 1
+                    e = rtb.Text.IndexOf(cEnd, s + 1) + 1
 
                 Else
 
                     s = rtb.Text.IndexOf(cStart)
-                    e = rtb.Text.IndexOf(cEnd, s)
+                    e = rtb.Text.IndexOf(cEnd, s + 1)
 
                 End If
 
@@ -211,12 +211,12 @@ Public Class SyntaxHighlighting
                         If bInvolveChars = True Then
 
                             s = rtb.Text.IndexOf(cStart, e)
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s) + 1, -1)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s + 1) + 1, -1)
 
                         Else
 
-                            s = rtb.Text.IndexOf(cStart, e)
-                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s), -1)
+                            s = rtb.Text.IndexOf(cStart, e + 1)
+                            e = If(s >= 0, rtb.Text.IndexOf(cEnd, s + 1), -1)
 
                         End If
 

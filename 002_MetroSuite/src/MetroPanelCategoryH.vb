@@ -1,147 +1,314 @@
 Imports System.ComponentModel
-
-Imports System.ComponentModel.Design
-Imports System.Windows.Forms.Design
 Imports System.Drawing.Drawing2D
 
-Imports System.Windows.Forms
+''' <summary>
+''' DefaultEvent makes a double-click in the designer create a Click handler.
+''' </summary>
+<System.Drawing.ToolboxBitmap(GetType(Panel)), DefaultEvent("Click")>
+Public Class MetroPanelCategoryH
+    Inherits Panel
 
-#Region "Design-Time"
+#Region "MouseState"
+    Private _mouseState As MouseState = MouseState.None
 
-Public Class MetroPanelCategoryHActionList
-    Inherits DesignerActionList
-
-    Private MyPanel As MetroPanelCategoryH
-    Private designerActionUISvc As DesignerActionUIService = Nothing
-
-    Public Sub New(component As IComponent)
-        MyBase.New(component)
-        ' Throws InvalidCastException when the component is not a MetroPanelCategoryH.
-        MyPanel = DirectCast(component, MetroPanelCategoryH)
-        designerActionUISvc = DirectCast(GetService(GetType(DesignerActionUIService)), DesignerActionUIService)
+    ''' <summary>
+    ''' Invalidate forces a repaint so the border switches to its hover color.
+    ''' </summary>
+    Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
+        _mouseState = MouseState.Over
+        Me.Invalidate()
+        MyBase.OnMouseEnter(e)
     End Sub
 
-    Public Property LineColor() As Color
-        Get
-            Return MyPanel.ColorScheme.LineColor
-        End Get
-        Set(value As Color)
-            MyPanel.ColorScheme.LineColor = value
-        End Set
-    End Property
-    ''' <summary>
-    ''' This color goes straight to the panel's own BackColor, while the other colors go through its
-    ''' ColorScheme.
-    ''' </summary>
-    Public Property BackColor() As Color
-        Get
-            Return MyPanel.BackColor
-        End Get
-        Set(value As Color)
-            MyPanel.BackColor = value
-        End Set
-    End Property
-    Public Property BackColorHover() As Color
-        Get
-            Return MyPanel.ColorScheme.BackColorHover
-        End Get
-        Set(value As Color)
-            MyPanel.ColorScheme.BackColorHover = value
-        End Set
-    End Property
-    Public Property BorderColor() As Color
-        Get
-            Return MyPanel.ColorScheme.BorderColor
-        End Get
-        Set(value As Color)
-            MyPanel.ColorScheme.BorderColor = value
-        End Set
-    End Property
-    Public Property BorderColorHover() As Color
-        Get
-            Return MyPanel.ColorScheme.BorderColorHover
-        End Get
-        Set(value As Color)
-            MyPanel.ColorScheme.BorderColorHover = value
-        End Set
-    End Property
-    Public Property Style() As Style
-        Get
-            Return MyPanel.Style
-        End Get
-        Set(value As Style)
-            MyPanel.Style = value
-        End Set
-    End Property
-    ''' <summary>
-    ''' The first argument of each item must match a public property name on this class, because the
-    ''' smart tag panel looks it up by name. The third argument must equal a header's text to be
-    ''' listed under that header. Display order follows the order of the Add calls.
-    ''' </summary>
-    Public Overrides Function GetSortedActionItems() As DesignerActionItemCollection
-        Dim items As New DesignerActionItemCollection()
+    Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
+        _mouseState = MouseState.None
+        Me.Invalidate()
+        MyBase.OnMouseLeave(e)
+    End Sub
 
-        items.Add(New DesignerActionHeaderItem("Colors"))
-        items.Add(New DesignerActionPropertyItem("LineColor", "Line Color", "Colors", "Sets the Line color."))
-        items.Add(New DesignerActionPropertyItem("BackColor", "Back Color", "Colors", "Sets the Back color."))
-        items.Add(New DesignerActionPropertyItem("BackColorHover", "Mouse Over Back Color", "Colors", "Sets the Back color of the control on mouse over."))
-        items.Add(New DesignerActionPropertyItem("BorderColor", "Border Color", "Colors", "Sets the Border color."))
-        items.Add(New DesignerActionPropertyItem("BorderColorHover", "Mouse Over Border Color", "Colors", "Sets the Border color of the control on mouse over."))
-        items.Add(New DesignerActionHeaderItem("Theming"))
-        items.Add(New DesignerActionPropertyItem("Style", "Style", "Theming", "Sets the Style."))
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        _mouseState = MouseState.Down
+        MyBase.OnMouseDown(e)
+    End Sub
 
-        Return items
-    End Function
-End Class
+    Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+        ' Release returns to Over, not None; only OnMouseLeave sets None.
+        _mouseState = MouseState.Over
+        MyBase.OnMouseUp(e)
+    End Sub
 
+    Enum MouseState
+        None = 0
+        Over = 1
+        Down = 2
+    End Enum
 #End Region
 
-Public Class MetroPanelCategoryHDesigner
-    Inherits ControlDesigner
-    Private Shadows ReadOnly Property Control() As MetroPanelCategoryH
-        Get
-            Dim x = DirectCast(MyBase.Control, MetroPanelCategoryH)
-            Return x
-        End Get
-    End Property
+#Region "Draw Control"
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        Dim g As Graphics = e.Graphics
+        g.Clear(Me.BackColor)
 
-    Private _actionLists As DesignerActionListCollection
-    Public Overrides ReadOnly Property ActionLists() As DesignerActionListCollection
-        Get
-            'when you load the control in a form,
-            'initialize a new actionlists instance.
+        Dim GradientPointBack As New Point(0, 0)
+        Dim myRec As New Rectangle(GradientPointBack, Me.Size)
+        Dim myBlend As New ColorBlend()
+        Select Case _mouseState
+            Case MouseState.Down
+                myBlend.Colors = New Color(2) {}
+                myBlend.Colors(0) = ColorScheme.BackColorHover
+                myBlend.Colors(1) = ColorScheme.BackColorHover
+                myBlend.Colors(2) = ColorScheme.BackColorHover
+                g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+            Case MouseState.None
+                myBlend.Colors = New Color(2) {}
+                myBlend.Colors(0) = Me.BackColor
+                myBlend.Colors(1) = Me.BackColor
+                myBlend.Colors(2) = Me.BackColor
+                g.DrawRectangle(New Pen(ColorScheme._BorderColor), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+            Case MouseState.Over
+                myBlend.Colors = New Color(2) {}
+                myBlend.Colors(0) = ColorScheme.BackColorHover
+                myBlend.Colors(1) = ColorScheme.BackColorHover
+                myBlend.Colors(2) = ColorScheme.BackColorHover
+                g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+        End Select
+        g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+        ' ColorBlend requires one position per color, starting at 0 and ending at 1; these three
+        ' positions pair with the three colors set above. Equal colors give a flat fill.
+        myBlend.Positions = New Single() {0F, 0.5F, 1F}
+        ' LinearGradientBrush throws ArgumentException when the width or height of myRec is 0, so
+        ' a control sized to zero in either direction gets no fill. The two black colors are only
+        ' placeholders that InterpolationColors replaces.
+        If myRec.Width > 0 AndAlso myRec.Height > 0 Then
+            Dim myLinear As New LinearGradientBrush(myRec, Color.Black, Color.Black, CSng(0.0F)) With {.InterpolationColors = myBlend}
+            g.FillRectangle(myLinear, myRec)
+            myLinear.Dispose()
+        End If
+        Dim linePen As New Pen(ColorScheme.LineColor, LineSize)
+        ' The pen is centered on y = 1, so with LineSize 4 it covers about y = -1 to 3 and its top
+        ' half is clipped.
+        g.DrawLine(linePen, 1, 1, Me.Width - 1, 1)
+        linePen.Dispose()
+        g.DrawString(TextHeadline, HeadlineFont, New SolidBrush(Me.ForeColor), New Point(8, 5))
+        ' With the default 275 x 64 size, the subline box is 250 x 14 at (12, 35), enough for
+        ' about one line in the 9 pt font.
+        Dim rectf As New RectangleF(12, 35, Me.Width - 25, Me.Height - 50)
+        g.DrawString(TextSubline, SubTextFont, New SolidBrush(Me.ForeColor), rectf)
+        ' The border is drawn after the fill and the text so it stays on top: the hover color for
+        ' Over and Down, BorderColor for None.
+        Select Case _mouseState
+            Case MouseState.Down
+                ' Width - 1 and Height - 1 keep the right and bottom edges inside the client area;
+                ' a 275 x 64 control gets a border from 0..274 and 0..63.
+                g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+            Case MouseState.Over
+                g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+            Case MouseState.None
+                g.DrawRectangle(New Pen(ColorScheme._BorderColor), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
+                Exit Select
+        End Select
+        ' Called last so Paint handlers draw over this content.
+        MyBase.OnPaint(e)
+    End Sub
+#End Region
 
-            If _actionLists Is Nothing Then
-                ' Created only on the first request; every later call returns this same
-                ' collection, so one action list exists per designer.
-                _actionLists = New DesignerActionListCollection()
-                'add your action list instance to the actionlists collection
-                _actionLists.Add(New MetroPanelCategoryHActionList(Me.Component))
-            End If
-            Return _actionLists
-
-        End Get
-    End Property
-
-    Public Overrides ReadOnly Property SelectionRules() As SelectionRules
-        Get
-            ' Moveable or'd with AllSizeable allows dragging and resizing from every edge and
-            ' corner.
-            Dim selectionRules__1 As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
-            selectionRules__1 = selectionRules__1 Or System.Windows.Forms.Design.SelectionRules.AllSizeable
-            Return selectionRules__1
-        End Get
-    End Property
+#Region "Properties"
+    ''' <summary>
+    ''' Only _LineColor has an initializer; the constructor assigns Style to set the other colors.
+    ''' </summary>
+    Private _colorScheme As New MainColorScheme()
+    Private _style As Style = Style.Light
+    Private _lineSize As Integer = 4
+    Private _drawBorders As Boolean = True
+    Private _textHeadline As String = "Überschrift"
+    Private _textSubline As String = "Der Text der im Panel.PanelText eingetragen wird, wird als Unterzeile angezeigt."
+    Private _headlineFont As New Font("Segoe UI", 14)
+    Private _subTextFont As New Font("Segoe UI", 9)
 
     ''' <summary>
-    ''' Names removed here are hidden from the Properties window. A name that is not present is
-    ''' ignored without an exception.
+    ''' ExpandableObjectConverter lets the designer expand the scheme and edit each color
+    ''' separately.
     ''' </summary>
-    Protected Overrides Sub PostFilterProperties(properties As System.Collections.IDictionary)
-        properties.Remove("Dock")
-        properties.Remove("ImeMode")
-        properties.Remove("AutoScroll")
-        properties.Remove("AutoSize")
-        MyBase.PostFilterProperties(properties)
+    <Description("Hier finden Sie alle Design-Properties"), [ReadOnly](False), TypeConverter(GetType(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
+    Public Property ColorScheme As MainColorScheme
+        Get
+            Return _colorScheme
+        End Get
+        Set(ByVal value As MainColorScheme)
+            _colorScheme = value
+        End Set
+    End Property
+
+    Public Class MainColorScheme
+        <Description("Gibt die Farbe der Linie an.")>
+        Public Property LineColor As Color
+            Get
+                Return _LineColor
+            End Get
+            Set(ByVal value As Color)
+                _LineColor = value
+            End Set
+        End Property
+
+        <Description("Gibt die Hintergrundfarbe bei aktiven Hover-Effekt an.")>
+        Public Property BackColorHover As Color
+            Get
+                Return _BackColorHover
+            End Get
+            Set(ByVal value As Color)
+                _BackColorHover = value
+            End Set
+        End Property
+
+        <Description("Gibt die Farbe für die Umrandung bei aktivem Hover-Effekt an.")>
+        Public Property BorderColorHover As Color
+            Get
+                Return _BorderColorHover
+            End Get
+            Set(ByVal value As Color)
+                _BorderColorHover = value
+            End Set
+        End Property
+
+        <Description("Gibt die Farbe für die Umrandung an.")>
+        Public Property BorderColor As Color
+            Get
+                Return _BorderColor
+            End Get
+            Set(ByVal value As Color)
+                _BorderColor = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' These public fields back the properties above; the Style setter writes them directly.
+        ''' </summary>
+        Public _LineColor As Color = Color.FromArgb(0, 164, 240)
+
+        Public _BackColorHover As Color
+
+        Public _BorderColorHover As Color
+
+        Public _BorderColor As Color
+    End Class
+
+    Public Sub New()
+        Me.ForeColor = Color.Black
+        Me.Font = New Font("Segoe UI", 9)
+        ' OnPaint clears and redraws the whole surface on every Invalidate, and double buffering
+        ' keeps that from flickering.
+        SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
+        Me.DoubleBuffered = True
+        Me.Size = New Size(275, 64)
+        Me.LineSize = 4
+        ' The setter writes the Light colours that the scheme fields have no initializers for.
+        Me.Style = Style.Light
     End Sub
+
+    <Description("Setzt das Design.")>
+    Public Property Style As Style
+        Get
+            Return _style
+        End Get
+        Set(ByVal value As Style)
+            _style = value
+            ' Presets write the backing fields directly, so choosing a preset overwrites any
+            ' scheme colors set in the designer. Costum leaves every color as it is.
+            If Me.Style = Style.Light Then
+                ColorScheme._LineColor = Color.FromArgb(0, 164, 240)
+                ColorScheme._BorderColor = Color.FromArgb(98, 98, 98)
+                ColorScheme._BorderColorHover = Color.FromArgb(0, 164, 240)
+                ' In Light and Dark, BackColorHover equals BackColor, so hovering changes only the
+                ' border color.
+                Me.BackColor = Color.White
+                ColorScheme._BackColorHover = Color.White
+                Me.ForeColor = Color.Black
+            ElseIf Me.Style = Style.Dark Then
+                Me.ForeColor = Color.FromArgb(153, 153, 153)
+                ColorScheme._LineColor = Color.FromArgb(0, 164, 240)
+                ColorScheme._BorderColor = Color.FromArgb(98, 98, 98)
+                ColorScheme._BorderColorHover = Color.FromArgb(0, 164, 240)
+                Me.BackColor = Color.FromArgb(40, 40, 40)
+                ColorScheme._BackColorHover = Color.FromArgb(40, 40, 40)
+            ElseIf Me.Style = Style.Soap Then
+                ColorScheme._LineColor = Color.FromArgb(21, 159, 79)
+                ColorScheme.BorderColorHover = Color.FromArgb(21, 159, 79)
+                ColorScheme._BorderColor = Color.FromArgb(210, 210, 210)
+                Me.BackColor = Color.FromArgb(215, 215, 215)
+                ColorScheme._BackColorHover = Color.FromArgb(225, 225, 225)
+                Me.ForeColor = Color.Black
+            ElseIf Me.Style = Style.Costum Then
+
+            End If
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Gibt an wie dick die Linie sein soll.")>
+    Public Property LineSize As Integer
+        Get
+            Return _lineSize
+        End Get
+        Set(ByVal value As Integer)
+            _lineSize = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Gibt an ob das Panel umrandet werden soll.")>
+    Public ReadOnly Property DrawBorders As Boolean
+        Get
+            Return _drawBorders
+        End Get
+    End Property
+
+    <Description("Gibt den Text für die Hauptzeile an.")>
+    Public Property TextHeadline As String
+        Get
+            Return _textHeadline
+        End Get
+        Set(ByVal value As String)
+            _textHeadline = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Gibt den Text für die Unterzeile an.")>
+    Public Property TextSubline As String
+        Get
+            Return _textSubline
+        End Get
+        Set(ByVal value As String)
+            _textSubline = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Gibt die Schriftart für die Hauptzeile an.")>
+    Public Property HeadlineFont() As Font
+        Get
+            Return _headlineFont
+        End Get
+        Set(ByVal value As Font)
+            _headlineFont = value
+            Me.Invalidate()
+        End Set
+    End Property
+
+    <Description("Gibt die Schriftart für die Unterzeile an.")>
+    Public Property SubTextFont() As Font
+        Get
+            Return _subTextFont
+        End Get
+        Set(ByVal value As Font)
+            _subTextFont = value
+            Me.Invalidate()
+        End Set
+    End Property
+#End Region
 End Class

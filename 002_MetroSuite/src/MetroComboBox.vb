@@ -29,7 +29,6 @@ Public Class MetroComboBox
     End Enum
     Private _CurrentState As Object
     Private _Expanded As Boolean
-    Private _value As String
 
 #End Region
 
@@ -43,7 +42,6 @@ Public Class MetroComboBox
         ' The Style setter writes into ColorScheme, so the scheme must exist before Style is
         ' assigned.
         Me.ColorScheme = New MainColorScheme()
-        _value = Me.Text
         Me.Font = New Font("Segoe UI", 9)
         ' OwnerDrawFixed is what makes DrawItem fire; DropDownList keeps the text from being
         ' edited.
@@ -188,7 +186,6 @@ Public Class MetroComboBox
         Dim B As New Bitmap(Me.Width, Me.Height)
         Dim G As Graphics = Graphics.FromImage(B)
 
-        Dim Cheight As Integer = 2
         G.Clear(ColorScheme._FillColor)
         G.SmoothingMode = SmoothingMode.HighQuality
 

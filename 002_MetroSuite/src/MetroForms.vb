@@ -203,7 +203,6 @@ Public Class Features
 #Region "Verhindere manuelle vergrößerung bzw. steuerung über die API (Vorsicht)"
 #If True Then
             MyBase.SetBoundsCore(x, y, 300, 480, specified)
-            Return
 #End If
 #End Region
 
@@ -339,7 +338,6 @@ Public Class Features
 #Region "Verhindere manuelle vergrößerung bzw. steuerung über die API (Vorsicht)"
 #If True Then
             MyBase.SetBoundsCore(x, y, 300, 480, specified)
-            Return
 #End If
 #End Region
 

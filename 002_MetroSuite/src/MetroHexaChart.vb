@@ -44,9 +44,7 @@ Partial Public Class MetroHexaChart
         Dim x As Single = (p2.X - p1.X) * (perc / 100) + p1.X
         Dim y As Single = (p2.Y - p1.Y) * (perc / 100) + p1.Y
 
-        Dim pt As Point = New Point(x, y)
-
-        Return pt
+        Return New Point(x, y)
     End Function
 
 #End Region
@@ -155,10 +153,8 @@ Partial Public Class MetroHexaChart
         Next
 
         If _DrawInnerStructure Then
-            Dim pointsArray() As Point = drawPoints2.ToArray
-            Dim pointArray() As Point = drawPoints.ToArray
-            g.DrawPolygon(structurePen, pointArray)
-            g.DrawPolygon(structurePen, pointsArray)
+            g.DrawPolygon(structurePen, drawPoints.ToArray)
+            g.DrawPolygon(structurePen, drawPoints2.ToArray)
         End If
         structurePen.Dispose() : pointPen.Dispose()
 

@@ -15,8 +15,6 @@ Public Class MetroHexaChartData
 
     Private _Description As String = ""
 
-    Private maxStored As Integer
-
     Private _borderColor As Color = Color.FromArgb(54, 116, 178)
     Private _PointColor As Color = Color.FromArgb(24, 100, 175)
 

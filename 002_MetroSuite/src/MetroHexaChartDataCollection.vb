@@ -35,7 +35,7 @@ Public Class MetroHexaChartDataCollection
 
     Protected Overrides Sub RemoveItem(ByVal index As Integer)
         'fire removing event before item is actually removed
-        RaiseEvent ItemRemoving(Me, New MetroHexaChartDataCollectionEventArgs((Me(index))))
+        RaiseEvent ItemRemoving(Me, New MetroHexaChartDataCollectionEventArgs(Me(index)))
         MyBase.RemoveItem(index)
     End Sub
 
@@ -44,7 +44,7 @@ Public Class MetroHexaChartDataCollection
     ''' </summary>
     Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As MetroHexaChartData)
         'fire removing event before item is actually removed
-        RaiseEvent ItemRemoving(Me, New MetroHexaChartDataCollectionEventArgs((Me(index))))
+        RaiseEvent ItemRemoving(Me, New MetroHexaChartDataCollectionEventArgs(Me(index)))
         MyBase.SetItem(index, item)
         'fire added event
         RaiseEvent ItemAdded(Me, New MetroHexaChartDataCollectionEventArgs(item))

@@ -89,9 +89,7 @@ Public Class MetroNavigationButton
                     ColorScheme._HoverArrowColor = Color.White
                     ColorScheme._AccentColor = Color.FromArgb(0, 122, 204)
                     ColorScheme._PressedColor = Color.FromArgb(54, 116, 178)
-                    Exit Select
                 Case Design.Style.Orange
-                    Exit Select
             End Select
             Invalidate()
         End Set
@@ -270,16 +268,12 @@ Public Class MetroNavigationButton
         Select Case If(Enabled, state, ButtonState.Disabled)
             Case ButtonState.Normal
                 DrawNormal(g, ArrowDirection)
-                Exit Select
             Case ButtonState.Hover
                 DrawHover(g, ArrowDirection)
-                Exit Select
             Case ButtonState.Pressed
                 DrawPressed(g, ArrowDirection)
-                Exit Select
             Case ButtonState.Disabled
                 DrawDisabled(g, ArrowDirection)
-                Exit Select
         End Select
 
         ' Called after the custom drawing, so Paint subscribers draw on top of the button.

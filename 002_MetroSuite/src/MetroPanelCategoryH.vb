@@ -59,21 +59,18 @@ Public Class MetroPanelCategoryH
                 myBlend.Colors(1) = ColorScheme.BackColorHover
                 myBlend.Colors(2) = ColorScheme.BackColorHover
                 g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
             Case MouseState.None
                 myBlend.Colors = New Color(2) {}
                 myBlend.Colors(0) = Me.BackColor
                 myBlend.Colors(1) = Me.BackColor
                 myBlend.Colors(2) = Me.BackColor
                 g.DrawRectangle(New Pen(ColorScheme._BorderColor), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
             Case MouseState.Over
                 myBlend.Colors = New Color(2) {}
                 myBlend.Colors(0) = ColorScheme.BackColorHover
                 myBlend.Colors(1) = ColorScheme.BackColorHover
                 myBlend.Colors(2) = ColorScheme.BackColorHover
                 g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
         End Select
         g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
         ' ColorBlend requires one position per color, starting at 0 and ending at 1; these three
@@ -83,7 +80,7 @@ Public Class MetroPanelCategoryH
         ' a control sized to zero in either direction gets no fill. The two black colors are only
         ' placeholders that InterpolationColors replaces.
         If myRec.Width > 0 AndAlso myRec.Height > 0 Then
-            Dim myLinear As New LinearGradientBrush(myRec, Color.Black, Color.Black, CSng(0.0F)) With {.InterpolationColors = myBlend}
+            Dim myLinear As New LinearGradientBrush(myRec, Color.Black, Color.Black, 0.0F) With {.InterpolationColors = myBlend}
             g.FillRectangle(myLinear, myRec)
             myLinear.Dispose()
         End If
@@ -104,13 +101,10 @@ Public Class MetroPanelCategoryH
                 ' Width - 1 and Height - 1 keep the right and bottom edges inside the client area;
                 ' a 275 x 64 control gets a border from 0..274 and 0..63.
                 g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
             Case MouseState.Over
                 g.DrawRectangle(New Pen(ColorScheme._BorderColorHover), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
             Case MouseState.None
                 g.DrawRectangle(New Pen(ColorScheme._BorderColor), New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
-                Exit Select
         End Select
         ' Called last so Paint handlers draw over this content.
         MyBase.OnPaint(e)

@@ -100,8 +100,7 @@ Public Class MetroPanelCategoryHDesigner
     Inherits ControlDesigner
     Private Shadows ReadOnly Property Control() As MetroPanelCategoryH
         Get
-            Dim x = DirectCast(MyBase.Control, MetroPanelCategoryH)
-            Return x
+            Return DirectCast(MyBase.Control, MetroPanelCategoryH)
         End Get
     End Property
 
@@ -127,9 +126,9 @@ Public Class MetroPanelCategoryHDesigner
         Get
             ' Moveable or'd with AllSizeable allows dragging and resizing from every edge and
             ' corner.
-            Dim selectionRules__1 As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
-            selectionRules__1 = selectionRules__1 Or System.Windows.Forms.Design.SelectionRules.AllSizeable
-            Return selectionRules__1
+            Dim rules As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
+            rules = rules Or System.Windows.Forms.Design.SelectionRules.AllSizeable
+            Return rules
         End Get
     End Property
 

@@ -100,8 +100,7 @@ Public Class MetroPanelCategoryVDesigner
     Inherits ControlDesigner
     Private Shadows ReadOnly Property Control() As MetroPanelCategoryV
         Get
-            Dim x = DirectCast(MyBase.Control, MetroPanelCategoryV)
-            Return x
+            Return DirectCast(MyBase.Control, MetroPanelCategoryV)
         End Get
     End Property
 
@@ -127,9 +126,9 @@ Public Class MetroPanelCategoryVDesigner
         Get
             ' Moveable combined with AllSizeable lets the panel be dragged and resized from any
             ' edge or corner.
-            Dim selectionRules__1 As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
-            selectionRules__1 = selectionRules__1 Or System.Windows.Forms.Design.SelectionRules.AllSizeable
-            Return selectionRules__1
+            Dim rules As SelectionRules = System.Windows.Forms.Design.SelectionRules.Visible Or System.Windows.Forms.Design.SelectionRules.Moveable
+            rules = rules Or System.Windows.Forms.Design.SelectionRules.AllSizeable
+            Return rules
         End Get
     End Property
 

@@ -29,9 +29,9 @@ Public Class MetroPicturebox
 
         ' UserPaint with AllPaintingInWmPaint and OptimizedDoubleBuffer lets OnPaint draw
         ' everything off screen. ResizeRedraw repaints the whole control on every size change.
-        SetStyle(DirectCast((ControlStyles.UserPaint Or _
-                             ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor _
-                             Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer), ControlStyles), _
+        SetStyle(ControlStyles.UserPaint Or _
+                 ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor _
+                 Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, _
                  True)
 
         UpdateStyles()
@@ -624,8 +624,8 @@ Public Class MetroPicturebox
         pts = {New Point(0, 0), New Point(CInt(unitX), 0), _
                New Point(0, CInt(unitY)), New Point(CInt(unitX), CInt(unitY))}
 
-        centerX = CSng(unitX / 2)
-        centerY = CSng(unitY / 2)
+        centerX = unitX / 2
+        centerY = unitY / 2
 
         ' Moves the corners so the centre is the origin.
         For u = 0 To 3
@@ -739,10 +739,10 @@ Public Class MetroPicturebox
     Private Function ZoomImage(ByVal BildBreite As Integer, ByVal BildHöhe As Integer, ByVal FensterBreite As Integer, ByVal FensterHöhe As Integer, ByVal Strech As Boolean) As Size
         Dim RealWidth As Integer = BildBreite
         Dim RealHeight As Integer = BildHöhe
-        Dim ImgRatio As Double = CDbl(RealWidth) / CDbl(RealHeight)
+        Dim ImgRatio As Double = RealWidth / RealHeight
         Dim WindowWidth As Integer = FensterBreite
         Dim WindowHeight As Integer = FensterHöhe
-        Dim WindowRatio As Double = CDbl(WindowWidth) / CDbl(WindowHeight)
+        Dim WindowRatio As Double = WindowWidth / WindowHeight
         Dim DoStreching As Boolean = Strech
         ' A zero size returns an empty Size (0, 0). The ratios above only give Infinity or NaN,
         ' with no exception.
@@ -751,18 +751,18 @@ Public Class MetroPicturebox
         End If
         If ((RealWidth > WindowWidth) Or (RealHeight > WindowHeight) Or (DoStreching)) Then
             If (ImgRatio <= WindowRatio) Then
-                RealWidth = CInt(RealWidth / (CDbl(RealHeight) / CDbl(WindowHeight)))
+                RealWidth = CInt(RealWidth / (RealHeight / WindowHeight))
                 RealHeight = WindowHeight
                 ' Both branches add 1 to the height. Example: 400x200 into 200x200 has ratio 2 >
                 ' 1, giving 200x101.
                 RealHeight += 1
             Else
-                RealHeight = CInt(RealHeight / (CDbl(RealWidth) / CDbl(WindowWidth)))
+                RealHeight = CInt(RealHeight / (RealWidth / WindowWidth))
                 RealWidth = WindowWidth
                 RealHeight += 1
             End If
         End If
-        Return New Size(CInt(RealWidth), CInt(RealHeight))
+        Return New Size(RealWidth, RealHeight)
     End Function
 
     ''' <summary>
@@ -784,8 +784,8 @@ Public Class MetroPicturebox
                 ' Alpha falls linearly with pen width. With glow 8 and feather 38 the alphas are
                 ' 33, 24, 14 and 5. Color.FromArgb throws when alpha leaves 0 to 255, so feather
                 ' must be between 0 and 255. A glow below 1 yields an empty bitmap.
-                alpha = CInt(feather - (CDbl(feather) / CDbl(glow)) * i)
-                Using pn As New Pen(Color.FromArgb(alpha, c), CSng(i)) With {.LineJoin = LineJoin.Round}
+                alpha = CInt(feather - (feather / glow) * i)
+                Using pn As New Pen(Color.FromArgb(alpha, c), i) With {.LineJoin = LineJoin.Round}
                     g.DrawPath(pn, gp)
                 End Using
             Next
@@ -919,7 +919,6 @@ Public Class MetroPicturebox
     ''' </summary>
     Private WithEvents T As New Timer With {.Enabled = False, .Interval = 1}
     Private _curVal As Integer = 0, _GlowIsVisible As Boolean = False
-    Private ColorRatio As Double = 0.0
 
     Public Sub StopTimer()
         T.[Stop]()

@@ -417,26 +417,26 @@ Public Class MetroSwitch
         ' outerRect is inset two pixels, and DrawRectangle includes its right and bottom edge, so
         ' with Width 90 the border runs from x 2 to 87. innerRectCenter fills from 3 to 86, just
         ' inside it.
-        Dim innerRectMeasurements = New Size((Width - 5), (Height - 5))
-        Dim innerRectCenterMeasurements = New Size((Width - 6), (Height - 6))
+        Dim innerRectMeasurements = New Size(Width - 5, Height - 5)
+        Dim innerRectCenterMeasurements = New Size(Width - 6, Height - 6)
 
-        Dim SwitchBrush = New SolidBrush(Color.FromArgb(ColorScheme.ColorSwitch.ToArgb()))
+        Dim SwitchBrush = New SolidBrush(ColorScheme.ColorSwitch)
         Dim SwitchPen As New Pen(ColorScheme.BorderColorSwitch), BorderPen As New Pen(ColorScheme.BorderColor)
         Dim LeftBrush As New SolidBrush(ColorScheme.ColorLeft), RightBrush As New SolidBrush(ColorScheme.ColorRight), FillBrush As New SolidBrush(ColorScheme.FillColor)
 
         Dim outerRect = New Rectangle(New Point(2, 2), innerRectMeasurements)
         Dim innerRectCenter = New Rectangle(New Point(3, 3), innerRectCenterMeasurements)
-        Dim threeParts = New Rectangle(New Point(0, 0), New Size((width2), (Height - 1)))
+        Dim threeParts = New Rectangle(New Point(0, 0), New Size(width2, Height - 1))
         ' Knob rectangles start at the top edge and are Height - 1 tall, so their outline stays
         ' inside the client area while overlapping the outer border. Fixed knobs are radius (14)
         ' wide, and otherwise width2 wide. With Width 90, the fixed right knob starts at x 76 (13
         ' wide), the wide right knob at 59, the wide middle knob at 29, and the fixed middle knob
         ' at 38, centred on 45.
-        Dim baseSwitchRound = New Rectangle(New Point(0, 0), New Size((radius), (Height - 1)))
-        Dim innerRectThreeParts = New Rectangle(New Point((Width - width2 - 1), 0), New Size((width2), (Height - 1)))
-        Dim rightSwitchRound = New Rectangle(New Point((Width - 14), 0), New Size((radius - 1), (Height - 1)))
-        Dim middleSwitchSquare = New Rectangle(New Point(CInt(halfOfWidth - width2 / 2 - 1), 0), New Size((width2), (Height - 1)))
-        Dim middleSwitchRound = New Rectangle(New Point(halfOfWidth - 7, 0), New Size((radius), (Height - 1)))
+        Dim baseSwitchRound = New Rectangle(New Point(0, 0), New Size(radius, Height - 1))
+        Dim innerRectThreeParts = New Rectangle(New Point(Width - width2 - 1, 0), New Size(width2, Height - 1))
+        Dim rightSwitchRound = New Rectangle(New Point(Width - 14, 0), New Size(radius - 1, Height - 1))
+        Dim middleSwitchSquare = New Rectangle(New Point(CInt(halfOfWidth - width2 / 2 - 1), 0), New Size(width2, Height - 1))
+        Dim middleSwitchRound = New Rectangle(New Point(halfOfWidth - 7, 0), New Size(radius, Height - 1))
 
         Dim g = e.Graphics
 

@@ -472,8 +472,6 @@ Public Class MetroTabControl
 
             If i = SelectedIndex Then
 
-                Dim Rct As Rectangle = GetTabRect(i)
-                Dim S As Point = Rct.Location
                 Dim F As Point = GetTabRect(i).Location
                 ' This widens the tab rectangle 2 px up and to the left, 3 px wider and 1 px
                 ' shorter. A tab rect of (2, 46, 120, 44) becomes (0, 44, 123, 43).
@@ -500,9 +498,9 @@ Public Class MetroTabControl
                     ' This is a triangle pointing left into the selected tab. With ItemSize.Height
                     ' 120, its tip is at (117, y+20) and its base runs along x = 124 from y+14 to
                     ' y+27, just past the separator at 123.
-                    P(0) = New Point((ItemSize.Height - 3), (GetTabRect(i).Location.Y + 20))
-                    P(1) = New Point((ItemSize.Height + 4), (GetTabRect(i).Location.Y + 14))
-                    P(2) = New Point((ItemSize.Height + 4), (GetTabRect(i).Location.Y + 27))
+                    P(0) = New Point(ItemSize.Height - 3, GetTabRect(i).Location.Y + 20)
+                    P(1) = New Point(ItemSize.Height + 4, GetTabRect(i).Location.Y + 14)
+                    P(2) = New Point(ItemSize.Height + 4, GetTabRect(i).Location.Y + 27)
                     Dim B2 As Brush = New SolidBrush(ColorScheme._PolygonColor)
                     G.FillPolygon(B2, P)
                     G.DrawPolygon(New Pen(ColorScheme._BorderColor), P)
@@ -562,8 +560,6 @@ Public Class MetroTabControl
 
             Else ' alles zeichnen
 
-                Dim Rct As Rectangle = GetTabRect(i)
-                Dim S As Point = Rct.Location
                 Dim F As Point = GetTabRect(i).Location
                 F = New Point(F.X - 2, F.Y - 2)
                 Dim R As New Rectangle(F, New Size(GetTabRect(i).Width + 3, GetTabRect(i).Height - 1))

@@ -183,11 +183,11 @@ Public Class MetroTabControlDesigner
         Get
             ' Moveable combined with AllSizeable lets the control be dragged and resized from
             ' every edge.
-            Dim selectionRules__1 As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
+            Dim rules As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
 
-            selectionRules__1 = selectionRules__1 Or SelectionRules.AllSizeable
+            rules = rules Or SelectionRules.AllSizeable
 
-            Return selectionRules__1
+            Return rules
         End Get
     End Property
 

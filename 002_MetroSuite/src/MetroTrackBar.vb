@@ -75,8 +75,7 @@ Public Class MetroTrackBar
             Dim leftChannelVolume As UInt16 = CType(val And &HFFFF, UInt16) 'Der linke Channel ist die untere 16-bit 
             ' This always scales to 0 to 100, whatever Maximum a trackbar uses. For example, 65535
             ' gives 100.
-            Dim returnvalue As Integer = Math.Round(leftChannelVolume / 655.35)
-            Return Returnvalue
+            Return Math.Round(leftChannelVolume / 655.35)
         End Function
     End Class
 
@@ -225,11 +224,10 @@ Public Class MetroTrackBar
         <Description("Gibt die Farbe der Linie auf der rechten Seite des Schalters an.")> _
         Public Property RightColor() As Color
             Get
-                ' VB names are case-insensitive, so this is the same field as _RightColor.
-                Return _rightColor
+                Return _RightColor
             End Get
             Set(ByVal value As Color)
-                _rightColor = value
+                _RightColor = value
             End Set
         End Property
     End Class
@@ -429,8 +427,7 @@ Public Class MetroTrackBarDesigner
             Dim rules As SelectionRules = SelectionRules.Visible Or SelectionRules.Moveable
             ' In fixed mode the designer allows only horizontal resizing.
             If Me.TrackBar.UseFixedSize Then
-                rules = CType((rules Or SelectionRules.LeftSizeable Or _
-                   SelectionRules.RightSizeable), SelectionRules)
+                rules = rules Or SelectionRules.LeftSizeable Or SelectionRules.RightSizeable
             Else
                 rules = rules Or SelectionRules.AllSizeable
             End If

@@ -13,7 +13,7 @@ Public Class Form2
         End Try
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MetroButton1.Click
+    Private Sub MetroButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MetroButton1.Click
         Try
             FileSystem.Kill(Form1.ListBox4.SelectedItem)
             FileSystem.Kill(Form1.ListBox4.SelectedItem)

@@ -27,7 +27,7 @@ Public Class MetroComboBox
         Over = 1
         Down = 2
     End Enum
-    Private _CurrentState As Object
+    Private _CurrentState As MouseState
     Private _Expanded As Boolean
 
 #End Region
@@ -265,12 +265,12 @@ Public Class MetroComboBox
         MyBase.OnMouseUp(e)
     End Sub
 
-    Protected Sub OnGotFocus(sender As Object, e As System.EventArgs) Handles Me.GotFocus
+    Protected Sub MetroComboBox_GotFocus(sender As Object, e As System.EventArgs) Handles Me.GotFocus
         _CurrentState = MouseState.Over
         Invalidate()
     End Sub
 
-    Protected Sub OnLostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
+    Protected Sub MetroComboBox_LostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
         _CurrentState = MouseState.None
         _Expanded = False
         Invalidate()

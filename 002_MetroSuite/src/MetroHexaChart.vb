@@ -122,27 +122,27 @@ Partial Public Class MetroHexaChart
     ''' six entries.
     ''' </summary>
     Private Sub DrawInnerStructure(ByVal g As Graphics, ByVal mid As Point, ByVal points() As Point)
-        Dim drawPoints As New List(Of Point)
-        Dim drawPoints2 As New List(Of Point)
-        Dim drawPoints3 As New List(Of Point)
+        Dim innerPoints As New List(Of Point)
+        Dim middlePoints As New List(Of Point)
+        Dim outerPoints As New List(Of Point)
         Dim structurePen As New Pen(ColorScheme._InnerStructureColor, _HexagonLineWidth - 2), pointPen As New Pen(ColorScheme._OuterPointsColor, 2)
         _DescriptionRects.Clear()
         For i = 0 To 5
-            Dim Pi As Point = GetPointOnLine(mid, points(i), 33)
-            drawPoints.Add(Pi)
+            Dim pt As Point = GetPointOnLine(mid, points(i), 33)
+            innerPoints.Add(pt)
 
-            Pi = GetPointOnLine(mid, points(i), 66)
-            drawPoints2.Add(Pi)
+            pt = GetPointOnLine(mid, points(i), 66)
+            middlePoints.Add(pt)
 
             If _DrawInnerStructure Then g.DrawLine(structurePen, mid, points(i))
 
 
-            Pi = GetPointOnLine(mid, points(i), 115)
-            drawPoints3.Add(Pi)
+            pt = GetPointOnLine(mid, points(i), 115)
+            outerPoints.Add(pt)
 
         Next
 
-        For Each _point In drawPoints3
+        For Each _point In outerPoints
             ' The hit box is 10x10 around the point, much larger than the drawn dot, so the
             ' tooltip is easy to reach.
             _DescriptionRects.Add(New Rectangle(_point.X - 5, _point.Y - 5, 10, 10))
@@ -153,8 +153,8 @@ Partial Public Class MetroHexaChart
         Next
 
         If _DrawInnerStructure Then
-            g.DrawPolygon(structurePen, drawPoints.ToArray)
-            g.DrawPolygon(structurePen, drawPoints2.ToArray)
+            g.DrawPolygon(structurePen, innerPoints.ToArray)
+            g.DrawPolygon(structurePen, middlePoints.ToArray)
         End If
         structurePen.Dispose() : pointPen.Dispose()
 
@@ -167,20 +167,20 @@ Partial Public Class MetroHexaChart
     ''' </summary>
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         If _ShowPointDescriptions Then
-            Dim ptr() As Rectangle = _DescriptionRects.ToArray
+            Dim pointRects() As Rectangle = _DescriptionRects.ToArray
             Dim d = -1
             If _MouseIsOverDataDesc = -1 Then
-                If ptr(0).Contains(e.Location) Then
+                If pointRects(0).Contains(e.Location) Then
                     d = 0
-                ElseIf ptr(1).Contains(e.Location) Then
+                ElseIf pointRects(1).Contains(e.Location) Then
                     d = 1
-                ElseIf ptr(2).Contains(e.Location) Then
+                ElseIf pointRects(2).Contains(e.Location) Then
                     d = 2
-                ElseIf ptr(3).Contains(e.Location) Then
+                ElseIf pointRects(3).Contains(e.Location) Then
                     d = 3
-                ElseIf ptr(4).Contains(e.Location) Then
+                ElseIf pointRects(4).Contains(e.Location) Then
                     d = 4
-                ElseIf ptr(5).Contains(e.Location) Then
+                ElseIf pointRects(5).Contains(e.Location) Then
                     d = 5
                 Else
                     d = -1
@@ -207,11 +207,11 @@ Partial Public Class MetroHexaChart
             ' skipped for that move.
             Try
                 If _DrawDataNames Then
-                    Dim rcs() As Rectangle = _DataRects.ToArray()
+                    Dim dataRects() As Rectangle = _DataRects.ToArray()
 
                     If _MouseIsOverDataDesc = -1 Then
-                        For i = 0 To rcs.Length - 1
-                            If rcs(i).Contains(e.Location) Then
+                        For i = 0 To dataRects.Length - 1
+                            If dataRects(i).Contains(e.Location) Then
                                 _MouseIsOverDataDesc = i
                                 If Not _ToolTipIsActive Then
                                     _ToolTipIsActive = True
@@ -223,7 +223,7 @@ Partial Public Class MetroHexaChart
                     End If
 
                     If Not _MouseIsOverDataDesc = -1 Then
-                        If Not rcs(_MouseIsOverDataDesc).Contains(e.Location) Then
+                        If Not dataRects(_MouseIsOverDataDesc).Contains(e.Location) Then
                             _MouseIsOverDataDesc = -1
                             tt.Hide(Me)
                             _ToolTipIsActive = False

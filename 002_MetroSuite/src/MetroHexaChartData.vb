@@ -4,7 +4,7 @@ Imports System.Drawing.Drawing2D
 ''' One data set drawn on the hexagon: six values, colours, a legend name and a tooltip description.
 ''' </summary>
 Public Class MetroHexaChartData
-    Private _value As Int32()
+    Private _Values As Int32()
     ''' <summary>
     ''' The fill and gradient defaults share the border colour's RGB at alpha 30, so the fill is
     ''' translucent.
@@ -163,7 +163,7 @@ Public Class MetroHexaChartData
     ''' <remarks>Das Array muss geordnet werden und 6 Werte aufweisen (Jeder Wert repräsentiert einen Teil des Hexagons)</remarks>
     Public Property Values() As Int32()
         Get
-            Return _value
+            Return _Values
         End Get
         Set(ByVal value As Int32())
             ' Arrays of any other length are ignored without notice, and Nothing throws
@@ -172,7 +172,7 @@ Public Class MetroHexaChartData
             If value.Length <> 6 Then
                 Exit Property
             End If
-            _value = value
+            _Values = value
 
         End Set
     End Property

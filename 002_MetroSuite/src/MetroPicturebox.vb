@@ -708,13 +708,13 @@ Public Class MetroPicturebox
     ''' must be a Bitmap, or the cast throws.
     ''' </summary>
     Private Shared Function DrawReflection(ByVal img As Image, ByVal toBG As Color) As Image
-        Dim reflectionHeigth As Integer = img.Height + 100
-        Dim b As New Bitmap(img.Width, reflectionHeigth, Imaging.PixelFormat.Format32bppPArgb)
+        Dim reflectionHeight As Integer = img.Height + 100
+        Dim b As New Bitmap(img.Width, reflectionHeight, Imaging.PixelFormat.Format32bppPArgb)
 
         ' The gradient spans the full height, but only the bottom band is filled. For a 200 px
         ' image the band covers positions 200 to 300 of 300, so it starts two thirds of the way to
         ' toBG.
-        Dim grf As Brush = New LinearGradientBrush(New Rectangle(0, 0, img.Width + 10, reflectionHeigth), Color.Transparent, toBG, LinearGradientMode.Vertical)
+        Dim grf As Brush = New LinearGradientBrush(New Rectangle(0, 0, img.Width + 10, reflectionHeight), Color.Transparent, toBG, LinearGradientMode.Vertical)
 
         b.SetResolution(img.HorizontalResolution, img.VerticalResolution)
         Using _g As Graphics = Graphics.FromImage(b)
@@ -734,22 +734,22 @@ Public Class MetroPicturebox
 
     ''' <summary>
     ''' Returns a size that keeps the image ratio. The image is scaled to the window when it is
-    ''' larger or when Strech is True, and left as is otherwise.
+    ''' larger or when Stretch is True, and left as is otherwise.
     ''' </summary>
-    Private Function ZoomImage(ByVal BildBreite As Integer, ByVal BildHöhe As Integer, ByVal FensterBreite As Integer, ByVal FensterHöhe As Integer, ByVal Strech As Boolean) As Size
+    Private Function ZoomImage(ByVal BildBreite As Integer, ByVal BildHöhe As Integer, ByVal FensterBreite As Integer, ByVal FensterHöhe As Integer, ByVal Stretch As Boolean) As Size
         Dim RealWidth As Integer = BildBreite
         Dim RealHeight As Integer = BildHöhe
         Dim ImgRatio As Double = RealWidth / RealHeight
         Dim WindowWidth As Integer = FensterBreite
         Dim WindowHeight As Integer = FensterHöhe
         Dim WindowRatio As Double = WindowWidth / WindowHeight
-        Dim DoStreching As Boolean = Strech
+        Dim DoStretching As Boolean = Stretch
         ' A zero size returns an empty Size (0, 0). The ratios above only give Infinity or NaN,
         ' with no exception.
         If ((BildBreite = 0) Or (BildHöhe = 0) Or (FensterBreite = 0) Or (FensterHöhe = 0)) Then
             Return Nothing
         End If
-        If ((RealWidth > WindowWidth) Or (RealHeight > WindowHeight) Or (DoStreching)) Then
+        If ((RealWidth > WindowWidth) Or (RealHeight > WindowHeight) Or (DoStretching)) Then
             If (ImgRatio <= WindowRatio) Then
                 RealWidth = CInt(RealWidth / (RealHeight / WindowHeight))
                 RealHeight = WindowHeight
@@ -801,20 +801,20 @@ Public Class MetroPicturebox
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim g As Graphics = e.Graphics
-        Dim c As Image
-        Dim r1, r3, r4 As Rectangle
+        Dim glowImage As Image
+        Dim boxRect, textboxLine, bottomLine As Rectangle
 
-        r1 = New Rectangle(10, 10, Me.Width - 20, Me.Height - 20)
+        boxRect = New Rectangle(10, 10, Me.Width - 20, Me.Height - 20)
 
-        c = CreateOuterGlow(g, r1, Me.ColorScheme._GlowColor, Me._GlowWidth, Me._GlowFeather)
+        glowImage = CreateOuterGlow(g, boxRect, Me.ColorScheme._GlowColor, Me._GlowWidth, Me._GlowFeather)
 
 
-        If _DrawBoxGlow Then g.DrawImage(c, 0, 0)
-        c.Dispose()
+        If _DrawBoxGlow Then g.DrawImage(glowImage, 0, 0)
+        glowImage.Dispose()
         ' Everything after this point is clipped to the frame: the picture, the animated glow, the
         ' caption and the borders. Paint handlers run with the same clip.
-        g.SetClip(r1)
-        g.FillRectangle(New SolidBrush(Me.ColorScheme._PictureboxColor), r1)
+        g.SetClip(boxRect)
+        g.FillRectangle(New SolidBrush(Me.ColorScheme._PictureboxColor), boxRect)
 
         DrawImage(g, Me.Image, Me._ImageMode)
 
@@ -823,10 +823,10 @@ Public Class MetroPicturebox
             ' The glow is drawn before the caption fill, so only its upper half shows over the
             ' picture. FadeBitmap scales it by the current animation value.
             If _DoGlowAnimation Then
-                r3 = New Rectangle(10, Me.Height - (20 + Me._TextboxHeight), Me.Width - 20, 1)
-                Dim glow As Image = CreateOuterGlow(g, r3, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
-                c = FadeBitmap(glow, _curVal) : glow.Dispose()
-                g.DrawImage(c, 0, 0) : c.Dispose()
+                textboxLine = New Rectangle(10, Me.Height - (20 + Me._TextboxHeight), Me.Width - 20, 1)
+                Dim glow As Image = CreateOuterGlow(g, textboxLine, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
+                glowImage = FadeBitmap(glow, _curVal) : glow.Dispose()
+                g.DrawImage(glowImage, 0, 0) : glowImage.Dispose()
             End If
 
             ' The fill runs 20 px past the frame, and the clip cuts it off.
@@ -848,10 +848,10 @@ Public Class MetroPicturebox
             If _DoGlowAnimation Then
                 ' A 1 px line on the bottom edge of the frame. Only the part inside the clip
                 ' shows.
-                r4 = New Rectangle(10, Me.Height - 10, Me.Width - 20, 1)
-                Dim glow As Image = CreateOuterGlow(g, r4, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
-                c = FadeBitmap(glow, _curVal) : glow.Dispose()
-                g.DrawImage(c, 0, 0) : c.Dispose()
+                bottomLine = New Rectangle(10, Me.Height - 10, Me.Width - 20, 1)
+                Dim glow As Image = CreateOuterGlow(g, bottomLine, Me.ColorScheme._GlowAnimationColor, 75, _GlowAnimationOpacity)
+                glowImage = FadeBitmap(glow, _curVal) : glow.Dispose()
+                g.DrawImage(glowImage, 0, 0) : glowImage.Dispose()
             End If
 
         End If
@@ -877,7 +877,7 @@ Public Class MetroPicturebox
         End If
 
         ' A fade-out still running turns back into a fade-in.
-        If _DoGlowAnimation Then _GlowIsVisible = False : T.Start()
+        If _DoGlowAnimation Then _GlowIsVisible = False : GlowTimer.Start()
         MyBase.OnMouseEnter(e)
     End Sub
 
@@ -892,7 +892,7 @@ Public Class MetroPicturebox
         If _DoGlowAnimation Then
             StopTimer()
             _GlowIsVisible = True
-            T.Start()
+            GlowTimer.Start()
         End If
 
         MyBase.OnMouseLeave(e)
@@ -917,18 +917,18 @@ Public Class MetroPicturebox
     ''' <summary>
     ''' Ticks move _curVal (0 to 100), which FadeBitmap uses as opacity.
     ''' </summary>
-    Private WithEvents T As New Timer With {.Enabled = False, .Interval = 1}
+    Private WithEvents GlowTimer As New Timer With {.Enabled = False, .Interval = 1}
     Private _curVal As Integer = 0, _GlowIsVisible As Boolean = False
 
     Public Sub StopTimer()
-        T.[Stop]()
+        GlowTimer.[Stop]()
     End Sub
 
     ''' <summary>
     ''' With speed 3, the fade-in goes 0, 3, up to 99 and stops, because 99 &gt; 97. The fade-out
     ''' goes 99, 96, down to 3, then sets 0 and stops.
     ''' </summary>
-    Public Sub Tick() Handles T.Tick
+    Public Sub Tick() Handles GlowTimer.Tick
         If _GlowIsVisible Then
             If _curVal > _GlowAnimationSpeed Then
                 _curVal -= _GlowAnimationSpeed

@@ -407,9 +407,9 @@ Public Class MetroSwitch
 
 #Region " On Paint "
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
-        ' CInt rounds halves to even. For Width 90 and Height 30, width2 = 30 and halfOfWidth =
+        ' CInt rounds halves to even. For Width 90 and Height 30, thirdOfWidth = 30 and halfOfWidth =
         ' 45. For Width 45, Width / 2 = 22.5 gives 22.
-        Dim width2 As Integer = CInt(Width / 3)
+        Dim thirdOfWidth As Integer = CInt(Width / 3)
         Dim halfOfWidth = CInt(Width / 2)
         Dim halfOfHeight = CInt(Height / 2)
         Dim radius = 14
@@ -426,16 +426,16 @@ Public Class MetroSwitch
 
         Dim outerRect = New Rectangle(New Point(2, 2), innerRectMeasurements)
         Dim innerRectCenter = New Rectangle(New Point(3, 3), innerRectCenterMeasurements)
-        Dim threeParts = New Rectangle(New Point(0, 0), New Size(width2, Height - 1))
+        Dim threeParts = New Rectangle(New Point(0, 0), New Size(thirdOfWidth, Height - 1))
         ' Knob rectangles start at the top edge and are Height - 1 tall, so their outline stays
         ' inside the client area while overlapping the outer border. Fixed knobs are radius (14)
-        ' wide, and otherwise width2 wide. With Width 90, the fixed right knob starts at x 76 (13
+        ' wide, and otherwise thirdOfWidth wide. With Width 90, the fixed right knob starts at x 76 (13
         ' wide), the wide right knob at 59, the wide middle knob at 29, and the fixed middle knob
         ' at 38, centred on 45.
         Dim baseSwitchRound = New Rectangle(New Point(0, 0), New Size(radius, Height - 1))
-        Dim innerRectThreeParts = New Rectangle(New Point(Width - width2 - 1, 0), New Size(width2, Height - 1))
+        Dim innerRectThreeParts = New Rectangle(New Point(Width - thirdOfWidth - 1, 0), New Size(thirdOfWidth, Height - 1))
         Dim rightSwitchRound = New Rectangle(New Point(Width - 14, 0), New Size(radius - 1, Height - 1))
-        Dim middleSwitchSquare = New Rectangle(New Point(CInt(halfOfWidth - width2 / 2 - 1), 0), New Size(width2, Height - 1))
+        Dim middleSwitchSquare = New Rectangle(New Point(CInt(halfOfWidth - thirdOfWidth / 2 - 1), 0), New Size(thirdOfWidth, Height - 1))
         Dim middleSwitchRound = New Rectangle(New Point(halfOfWidth - 7, 0), New Size(radius, Height - 1))
 
         Dim g = e.Graphics

@@ -609,7 +609,7 @@ Public Class MetroTabControl
 
 #Region "Animation & Changes"
 
-    Public Sub AnimationLeftScroll(ByVal Control1 As Control, ByVal Control2 As Control)
+    Public Sub AnimationLeftScroll(ByVal fromPage As Control, ByVal toPage As Control)
 
         ' Any failure, such as a page of zero width making Bitmap throw, is swallowed. The slide
         ' is skipped, but the selection change still goes on.
@@ -617,38 +617,38 @@ Public Class MetroTabControl
 
             ' Frames go straight to the screen with no delay between them. Only the step size
             ' (Speed) decides how long the slide lasts.
-            Dim G As Graphics = Control1.CreateGraphics()
-            Dim B As New Bitmap(Control1.Width, Control1.Height)
-            Dim B2 As New Bitmap(Control2.Width, Control2.Height)
-            Control1.DrawToBitmap(B, New Rectangle(0, 0, Control1.Width, Control1.Height))
-            Control2.DrawToBitmap(B2, New Rectangle(0, 0, Control2.Width, Control2.Height))
+            Dim G As Graphics = fromPage.CreateGraphics()
+            Dim B As New Bitmap(fromPage.Width, fromPage.Height)
+            Dim B2 As New Bitmap(toPage.Width, toPage.Height)
+            fromPage.DrawToBitmap(B, New Rectangle(0, 0, fromPage.Width, fromPage.Height))
+            toPage.DrawToBitmap(B2, New Rectangle(0, 0, toPage.Width, toPage.Height))
             ' Child controls paint themselves over the page surface, so they are hidden while the
             ' frames are drawn straight onto the page's Graphics. Both pages get them back
             ' afterwards.
-            For Each _Control As Control In Control1.Controls
+            For Each _Control As Control In fromPage.Controls
                 _Control.Hide()
             Next
             Dim X As Integer
             ' Rounds the width down to a multiple of the step so the loop lands exactly on its
             ' last step. Width 200 and speed 9 give 200 - 2 = 198, so frames are drawn at X 0, 9,
             ' …, 198. Speed is held in 1..100, which keeps both Mod and Step away from zero.
-            Dim Increasing As Integer = Control1.Width - Control1.Width Mod _Speed
+            Dim Increasing As Integer = fromPage.Width - fromPage.Width Mod _Speed
             For X = 0 To Increasing Step _Speed
-                G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
-                G.DrawImage(B2, New Rectangle(X - Control2.Width, 0, Control2.Width, Control2.Height))
+                G.DrawImage(B, New Rectangle(X, 0, fromPage.Width, fromPage.Height))
+                G.DrawImage(B2, New Rectangle(X - toPage.Width, 0, toPage.Width, toPage.Height))
             Next
             ' The loop stops short of the full width, so one more frame at X = width leaves the
             ' old page fully pushed out and the new one exactly in place.
-            X = Control1.Width
-            G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
-            G.DrawImage(B2, New Rectangle(X - Control2.Width, 0, Control2.Width, Control2.Height))
+            X = fromPage.Width
+            G.DrawImage(B, New Rectangle(X, 0, fromPage.Width, fromPage.Height))
+            G.DrawImage(B2, New Rectangle(X - toPage.Width, 0, toPage.Width, toPage.Height))
             G.Dispose() : B.Dispose() : B2.Dispose()
-            SelectedTab = Control2
-            For Each _Control As Control In Control2.Controls
+            SelectedTab = toPage
+            For Each _Control As Control In toPage.Controls
                 _Control.Show()
             Next
 
-            For Each _Control As Control In Control1.Controls
+            For Each _Control As Control In fromPage.Controls
                 _Control.Show()
             Next
 
@@ -698,39 +698,39 @@ Public Class MetroTabControl
         End Try
     End Sub
 
-    Private Sub AnimationRightScroll(ByVal Control1 As Control, ByVal Control2 As Control)
+    Private Sub AnimationRightScroll(ByVal fromPage As Control, ByVal toPage As Control)
 
         Try
 
-            Dim G As Graphics = Control1.CreateGraphics()
-            Dim B As New Bitmap(Control1.Width, Control1.Height)
-            Dim B2 As New Bitmap(Control2.Width, Control2.Height)
-            Control1.DrawToBitmap(B, New Rectangle(0, 0, Control1.Width, Control1.Height))
-            Control2.DrawToBitmap(B2, New Rectangle(0, 0, Control2.Width, Control2.Height))
-            For Each _Control As Control In Control1.Controls
+            Dim G As Graphics = fromPage.CreateGraphics()
+            Dim B As New Bitmap(fromPage.Width, fromPage.Height)
+            Dim B2 As New Bitmap(toPage.Width, toPage.Height)
+            fromPage.DrawToBitmap(B, New Rectangle(0, 0, fromPage.Width, fromPage.Height))
+            toPage.DrawToBitmap(B2, New Rectangle(0, 0, toPage.Width, toPage.Height))
+            For Each _Control As Control In fromPage.Controls
                 _Control.Hide()
             Next
             Dim X As Integer
-            Dim Increasing As Integer = Control1.Width - Control1.Width Mod _Speed
+            Dim Increasing As Integer = fromPage.Width - fromPage.Width Mod _Speed
             ' This is the mirror of the left scroll. X runs from 0 down to -198 for the same 200
             ' px and speed 9. The new page follows from the right edge, at X + width.
             For X = 0 To -Increasing Step -_Speed
-                G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
-                G.DrawImage(B2, New Rectangle(X + Control2.Width, 0, Control2.Width, Control2.Height))
+                G.DrawImage(B, New Rectangle(X, 0, fromPage.Width, fromPage.Height))
+                G.DrawImage(B2, New Rectangle(X + toPage.Width, 0, toPage.Width, toPage.Height))
             Next
-            X = -Control1.Width
-            G.DrawImage(B, New Rectangle(X, 0, Control1.Width, Control1.Height))
-            G.DrawImage(B2, New Rectangle(X + Control2.Width, 0, Control2.Width, Control2.Height))
+            X = -fromPage.Width
+            G.DrawImage(B, New Rectangle(X, 0, fromPage.Width, fromPage.Height))
+            G.DrawImage(B2, New Rectangle(X + toPage.Width, 0, toPage.Width, toPage.Height))
             G.Dispose() : B.Dispose() : B2.Dispose()
 
             ' Tabwechsel
-            SelectedTab = Control2
+            SelectedTab = toPage
 
-            For Each _Control As Control In Control2.Controls
+            For Each _Control As Control In toPage.Controls
                 _Control.Show()
             Next
 
-            For Each _Control As Control In Control1.Controls
+            For Each _Control As Control In fromPage.Controls
                 _Control.Show()
             Next
 

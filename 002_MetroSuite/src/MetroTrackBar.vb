@@ -14,7 +14,7 @@ Public Class MetroTrackBar
     Inherits Windows.Forms.Control
 
     ''' <summary>
-    ''' Writing these fields directly skips the clamping and the OnResize recalculation done by
+    ''' Writing these fields directly skips the clamping and the UpdateSliderPosition recalculation done by
     ''' Minimum, Maximum and Value.
     ''' </summary>
     Public maxVal, minVal, val, sliderPos As Integer
@@ -27,10 +27,10 @@ Public Class MetroTrackBar
     Public Const sliderHeight As Integer = 16
     'Instanz des SoundMixers
     <DllImport("winmm.dll")> _
-    Public Shared Function waveOutGetVolume(ByVal p0 As IntPtr, ByRef p1 As UInt32) As Integer
+    Public Shared Function waveOutGetVolume(ByVal hwo As IntPtr, ByRef pdwVolume As UInt32) As Integer
     End Function
     <DllImport("winmm.dll")> _
-    Public Shared Function waveOutSetVolume(ByVal p0 As IntPtr, ByVal p1 As UInt32) As Integer
+    Public Shared Function waveOutSetVolume(ByVal hwo As IntPtr, ByVal dwVolume As UInt32) As Integer
     End Function
 
     Sub SetValueToAppVolume(ByVal Trackbar As MetroTrackBar)
@@ -92,45 +92,45 @@ Public Class MetroTrackBar
         ' Style Light replaces the green default left colour of MainColorScheme with the blue one.
         Me.Style = MetroSuite.Style.Light
         ' This sets the start position. With the defaults above it gives 0.5 * (200 - 6) = 97.
-        OnResize()
+        UpdateSliderPosition()
     End Sub
     ' Schalter und Linie werden neu berechnet
-    Private Sub OnResize()
+    Private Sub UpdateSliderPosition()
         ' The free travel is Width minus sliderWidth, so the switch never leaves the control. For
         ' example, val 50 of 0..100 at Width 200 gives 0.5 * 194 = 97. An empty range (Minimum =
         ' Maximum) counts as 1, which puts the switch at the start.
         sliderPos = Convert.ToInt32(((val - minVal) / Math.Max(1, maxVal - minVal)) * (MyBase.Width - sliderWidth))
         MyBase.Invalidate()
     End Sub
-    Private Sub OnResize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SizeChanged
-        OnResize()
+    Private Sub MetroTrackBar_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SizeChanged
+        UpdateSliderPosition()
     End Sub
-    Private Sub OnMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub MetroTrackBar_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
         If e.Button = MouseButtons.Left Then
             ' Only the left button starts a drag, and only a left release ends it.
             isPressed = True
         End If
     End Sub
-    Private Sub OnMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub MetroTrackBar_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
         If isPressed Then
             ' This centres the switch on the cursor, then clamps it to 0..Width - sliderWidth.
             sliderPos = e.X - sliderWidth \ 2     ' Die Position des Schalters wird berechnet und 
             If sliderPos < 0 Then sliderPos = 0   ' liegt zwischen 0 und Width - SwitchWidth
             If sliderPos > Width - sliderWidth Then sliderPos = Width - sliderWidth
-            ' This is the inverse of OnResize. For example, sliderPos 97 at Width 200 gives 97 /
+            ' This is the inverse of UpdateSliderPosition. For example, sliderPos 97 at Width 200 gives 97 /
             ' 194 * 100 = 50. Convert.ToInt32 rounds halves to even.
             val = Convert.ToInt32((sliderPos / (Width - sliderWidth)) * (maxVal - minVal)) + minVal
             MyBase.Invalidate()
         End If
     End Sub
-    Private Sub OnMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub MetroTrackBar_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
         If e.Button = MouseButtons.Left Then
             isPressed = False
         End If
     End Sub
 
     ' Das Bedienelment wird gezeichnet
-    Private Sub OnPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
+    Private Sub MetroTrackBar_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Me.Paint
         ' In free layout the bar fills the middle half of the height, starting at one quarter.
         Dim y As Integer = CType(Me.Height() / 4, Integer)
         Dim h As Integer = CType(Me.Height() / 2, Integer)
@@ -244,7 +244,7 @@ Public Class MetroTrackBar
             ' Maximum holds.
             If maxVal < minVal Then minVal = maxVal
             If val > maxVal Then val = maxVal
-            OnResize()
+            UpdateSliderPosition()
         End Set
     End Property
     <Description("Gibt die Dicke des Schalters an.")> _
@@ -282,7 +282,7 @@ Public Class MetroTrackBar
             ' Raising Minimum pushes Maximum up if needed. Minimum here already equals minVal.
             If minVal > maxVal Then maxVal = minVal
             If val < minVal Then val = Minimum
-            OnResize()
+            UpdateSliderPosition()
         End Set
     End Property
     <Description("Gibt den derzeitigen Wert der Trackbar an.")> _
@@ -294,7 +294,7 @@ Public Class MetroTrackBar
             val = Value
             If val < minVal Then val = minVal
             If val > maxVal Then val = maxVal
-            OnResize()
+            UpdateSliderPosition()
         End Set
     End Property
     <Description("Gibt an ob der Schalter und die Linie eine fixe Größe haben sollen.")> _
@@ -304,7 +304,7 @@ Public Class MetroTrackBar
         End Get
         Set(ByVal Value As Boolean)
             If Value = True Then
-                ' Setting Size raises SizeChanged, so OnResize runs here with the old sliderWidth.
+                ' Setting Size raises SizeChanged, so UpdateSliderPosition runs here with the old sliderWidth.
                 ' Only the height is fixed; the width stays as it was set.
                 Me.Size = New Size(Me.Width, 20)
                 sliderWidth = 6

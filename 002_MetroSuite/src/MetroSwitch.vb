@@ -407,11 +407,10 @@ Public Class MetroSwitch
 
 #Region " On Paint "
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
-        ' CInt rounds halves to even. For Width 90 and Height 30, thirdOfWidth = 30 and halfOfWidth =
-        ' 45. For Width 45, Width / 2 = 22.5 gives 22.
+        ' CInt rounds halves to even. For Width 90 and Height 30, thirdOfWidth = 30 and
+        ' halfOfWidth = 45. For Width 45, Width / 2 = 22.5 gives 22.
         Dim thirdOfWidth As Integer = CInt(Width / 3)
         Dim halfOfWidth = CInt(Width / 2)
-        Dim halfOfHeight = CInt(Height / 2)
         Dim radius = 14
 
         ' outerRect is inset two pixels, and DrawRectangle includes its right and bottom edge, so
@@ -429,12 +428,12 @@ Public Class MetroSwitch
         Dim threeParts = New Rectangle(New Point(0, 0), New Size(thirdOfWidth, Height - 1))
         ' Knob rectangles start at the top edge and are Height - 1 tall, so their outline stays
         ' inside the client area while overlapping the outer border. Fixed knobs are radius (14)
-        ' wide, and otherwise thirdOfWidth wide. With Width 90, the fixed right knob starts at x 76 (13
-        ' wide), the wide right knob at 59, the wide middle knob at 29, and the fixed middle knob
-        ' at 38, centred on 45.
+        ' wide, and otherwise thirdOfWidth wide. With Width 90, the fixed right knob starts at
+        ' x 76 (13 wide), the wide right knob at 59, the wide middle knob at 29, and the fixed
+        ' middle knob at 38, centred on 45.
         Dim baseSwitchRound = New Rectangle(New Point(0, 0), New Size(radius, Height - 1))
         Dim innerRectThreeParts = New Rectangle(New Point(Width - thirdOfWidth - 1, 0), New Size(thirdOfWidth, Height - 1))
-        Dim rightSwitchRound = New Rectangle(New Point(Width - 14, 0), New Size(radius - 1, Height - 1))
+        Dim rightSwitchRound = New Rectangle(New Point(Width - radius, 0), New Size(radius - 1, Height - 1))
         Dim middleSwitchSquare = New Rectangle(New Point(CInt(halfOfWidth - thirdOfWidth / 2 - 1), 0), New Size(thirdOfWidth, Height - 1))
         Dim middleSwitchRound = New Rectangle(New Point(halfOfWidth - 7, 0), New Size(radius, Height - 1))
 

@@ -14,8 +14,8 @@ Public Class MetroTrackBar
     Inherits Windows.Forms.Control
 
     ''' <summary>
-    ''' Writing these fields directly skips the clamping and the UpdateSliderPosition recalculation done by
-    ''' Minimum, Maximum and Value.
+    ''' Writing these fields directly skips the clamping and the UpdateSliderPosition
+    ''' recalculation done by Minimum, Maximum and Value.
     ''' </summary>
     Public maxVal, minVal, val, sliderPos As Integer
     Dim isPressed As Boolean
@@ -117,8 +117,8 @@ Public Class MetroTrackBar
             sliderPos = e.X - sliderWidth \ 2     ' Die Position des Schalters wird berechnet und 
             If sliderPos < 0 Then sliderPos = 0   ' liegt zwischen 0 und Width - SwitchWidth
             If sliderPos > Width - sliderWidth Then sliderPos = Width - sliderWidth
-            ' This is the inverse of UpdateSliderPosition. For example, sliderPos 97 at Width 200 gives 97 /
-            ' 194 * 100 = 50. Convert.ToInt32 rounds halves to even.
+            ' This is the inverse of UpdateSliderPosition. For example, sliderPos 97 at Width 200
+            ' gives 97 / 194 * 100 = 50. Convert.ToInt32 rounds halves to even.
             val = Convert.ToInt32((sliderPos / (Width - sliderWidth)) * (maxVal - minVal)) + minVal
             MyBase.Invalidate()
         End If
@@ -304,8 +304,8 @@ Public Class MetroTrackBar
         End Get
         Set(ByVal Value As Boolean)
             If Value = True Then
-                ' Setting Size raises SizeChanged, so UpdateSliderPosition runs here with the old sliderWidth.
-                ' Only the height is fixed; the width stays as it was set.
+                ' Setting Size raises SizeChanged, so UpdateSliderPosition runs here with the old
+                ' sliderWidth. Only the height is fixed; the width stays as it was set.
                 Me.Size = New Size(Me.Width, 20)
                 sliderWidth = 6
                 Me.UseSwitchBorders = True

@@ -49,8 +49,7 @@ Public Class MetroPanelCategoryH
         Dim g As Graphics = e.Graphics
         g.Clear(Me.BackColor)
 
-        Dim GradientPointBack As New Point(0, 0)
-        Dim myRec As New Rectangle(GradientPointBack, Me.Size)
+        Dim myRec As New Rectangle(New Point(0, 0), Me.Size)
         Dim myBlend As New ColorBlend()
         Select Case _mouseState
             Case MouseState.Down

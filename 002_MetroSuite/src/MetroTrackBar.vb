@@ -140,39 +140,39 @@ Public Class MetroTrackBar
         Dim leftBrush As New SolidBrush(Me.ColorScheme.LeftColor)
         Dim rightBrush As New SolidBrush(Me.ColorScheme.RightColor)
         Dim switchBrush As New SolidBrush(Me.ColorScheme.SwitchColor)
-        Dim recRight As Rectangle
+        Dim rect As Rectangle
         ' Free layout scales the bar and switch with Height. Fixed layout uses BarSize and
         ' sliderHeight centred vertically.
         If Not Me.UseFixedSize Then
-            recRight = New Rectangle(0, y, sliderPos, h)
-            e.Graphics.DrawRectangle(lPen, recRight)
-            e.Graphics.FillRectangle(leftBrush, recRight)
+            rect = New Rectangle(0, y, sliderPos, h)
+            e.Graphics.DrawRectangle(lPen, rect)
+            e.Graphics.FillRectangle(leftBrush, rect)
 
-            recRight = New Rectangle(sliderPos + Me.sliderWidth, y, MyBase.Width - sliderPos + Me.sliderWidth, h)
-            e.Graphics.DrawRectangle(rPen, recRight)
-            e.Graphics.FillRectangle(rightBrush, recRight)
+            rect = New Rectangle(sliderPos + Me.sliderWidth, y, MyBase.Width - sliderPos + Me.sliderWidth, h)
+            e.Graphics.DrawRectangle(rPen, rect)
+            e.Graphics.FillRectangle(rightBrush, rect)
             e.Graphics.FillRectangle(switchBrush, New Rectangle(sliderPos, 0, Me.sliderWidth, Me.Height()))
             If Me.UseSwitchBorders Then
                 ' This starts one pixel left and is one pixel wider, so the outline surrounds the
                 ' switch.
-                recRight = New Rectangle(sliderPos - 1, CType((Me.Height() - sliderHeight) / 2, Integer), Me.sliderWidth + 1, sliderHeight)
-                e.Graphics.DrawRectangle(System.Drawing.Pens.White(), recRight)
+                rect = New Rectangle(sliderPos - 1, CType((Me.Height() - sliderHeight) / 2, Integer), Me.sliderWidth + 1, sliderHeight)
+                e.Graphics.DrawRectangle(System.Drawing.Pens.White(), rect)
             End If
         Else
             If Me.UseFixedSize Then
-                recRight = New Rectangle(0, CType((Me.Height() - Me.BarSize) / 2, Integer), sliderPos, Me.BarSize)
-                e.Graphics.DrawRectangle(lPen, recRight)
-                e.Graphics.FillRectangle(leftBrush, recRight)
+                rect = New Rectangle(0, CType((Me.Height() - Me.BarSize) / 2, Integer), sliderPos, Me.BarSize)
+                e.Graphics.DrawRectangle(lPen, rect)
+                e.Graphics.FillRectangle(leftBrush, rect)
                 'Rechte Seite zeichnen
-                recRight = New Rectangle(sliderPos + sliderWidth, CType((Me.Height() - Me.BarSize) / 2, Integer), MyBase.Width - sliderPos + Me.sliderWidth, Me.BarSize)
-                e.Graphics.DrawRectangle(rPen, recRight)
-                e.Graphics.FillRectangle(rightBrush, recRight)
+                rect = New Rectangle(sliderPos + sliderWidth, CType((Me.Height() - Me.BarSize) / 2, Integer), MyBase.Width - sliderPos + Me.sliderWidth, Me.BarSize)
+                e.Graphics.DrawRectangle(rPen, rect)
+                e.Graphics.FillRectangle(rightBrush, rect)
 
                 'Schalter zeichnen
                 e.Graphics.FillRectangle(switchBrush, New Rectangle(sliderPos, CType((Me.Height() - sliderHeight) / 2, Integer), Me.sliderWidth, sliderHeight))
                 If Me.UseSwitchBorders Then
-                    recRight = New Rectangle(sliderPos - 1, CType((Me.Height() - sliderHeight) / 2, Integer), Me.sliderWidth + 1, sliderHeight)
-                    e.Graphics.DrawRectangle(System.Drawing.Pens.White(), recRight)
+                    rect = New Rectangle(sliderPos - 1, CType((Me.Height() - sliderHeight) / 2, Integer), Me.sliderWidth + 1, sliderHeight)
+                    e.Graphics.DrawRectangle(System.Drawing.Pens.White(), rect)
                 End If
             End If
 
